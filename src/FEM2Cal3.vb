@@ -35,6 +35,10 @@ Public Class FEM2Cal3
     ''' </summary>
     Private XG(9), YG(9) As Double
     Private XGI(), YGI(), Xvar(2) As Single
+    ''' <summary>
+    ''' Set by FALoadSet when a positional load lies outside the model; the run then stops.
+    ''' </summary>
+    Private KoutFA As Integer
 
     ''' <summary>
     ''' Reaction at each supported node. For every element containing the node, it rebuilds Ek,
@@ -716,7 +720,8 @@ Public Class FEM2Cal3
             ' ie = 0 after the element lookup is treated as a point outside the model.
             If ie = 0 Then
                 MsgBox("座標位置荷重の座標が構造外にあります！", , "データエラー")
-                Me.Close()
+                KoutFA = 1
+                Exit Sub
             End If
             'Setting of the proper element
             For id = 1 To 8
@@ -2499,6 +2504,12 @@ Public Class FEM2Cal3
         w2inc = 0.8 / FEM2Com.NKmax
         For nk = 1 To FEM2Com.NKmax
             Call LoadSet()
+            If KoutFA > 0 Then
+                SwK.Close()
+                gr.Dispose()
+                Me.Close()
+                Exit Sub
+            End If
             sbuf = "要素計算中   "
             Call FEM2Com.TimCal(1, bura)
             sbuf = sbuf + bura

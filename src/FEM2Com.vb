@@ -667,7 +667,8 @@ Module FEM2Com
         ReDim used(Npoint)
         For ie = 1 To Nelem
             For kn = 1 To 8
-                used(NNelem(ie, kn)) = 1
+                nno = NNelem(ie, kn)
+                If nno >= 1 And nno <= Npoint Then used(nno) = 1
             Next
         Next
         For ip = 1 To Npoint
@@ -688,15 +689,13 @@ Module FEM2Com
         For ie = 1 To Nelem
             For kn = 1 To 7 Step 2
                 idx = NNelem(ie, kn)
-                If used(idx) = 0 Then
-                    used(idx) = 1
-                End If
+                If idx >= 1 And idx <= Npoint Then used(idx) = 1
             Next
         Next
         For ie = 1 To Nelem
             For kn = 2 To 8 Step 2
                 idx = NNelem(ie, kn)
-                If used(idx) > 0 Then
+                If idx >= 1 And idx <= Npoint AndAlso used(idx) > 0 Then
                     num += 1
                     head = "Error" & LTrim(Str(num))
                     errMsg(num) = head & "  節点番号" & Str(idx) & "が頂点と中間節点に使われています！"
@@ -1127,11 +1126,12 @@ Module FEM2Com
     ''' <summary>
     ''' Reads the UTF-8 data file written by DfileOutU, and the line order here must match it
     ''' exactly. Every header line is "label,value" and only field 1 is used. A wrong first line
-    ''' returns before any global is touched. A malformed later line throws from CInt or CSng after
-    ''' earlier globals have already been replaced.
+    ''' returns before any global is touched, with kh = -1. A malformed later line throws from CInt
+    ''' or CSng after earlier globals have already been replaced.
     ''' </summary>
-    Public Sub DfileInputU(ByVal fxx As String)
+    Public Sub DfileInputU(ByVal fxx As String, Optional ByRef kh As Integer = 0)
         Dim i, j, k, d As Integer
+        kh = -1
         Dim sr As New System.IO.StreamReader(fxx)
         Dim items() As String = sr.ReadLine().Split(","c)
         If items(0) <> "プログラム名" Then
@@ -1144,6 +1144,7 @@ Module FEM2Com
             sr.Close()
             Return
         End If
+        kh = 0
         Title = sr.ReadLine()
         items = sr.ReadLine().Split(","c)
         Ntype = CInt(items(1))
@@ -1570,6 +1571,27 @@ Module FEM2Com
         sw.Close()
         line = "データをファイルへ保存しました。"
         MsgBox(line, MsgBoxStyle.OkOnly, "ファイル保存完了")
+    End Sub
+
+    ''' <summary>
+    ''' Reads the model file fxx with DfileInputU, with FEM2Post's messages for a file that can't
+    ''' be opened or read. kh = -1 when no model was read, also for a file that isn't FEM2D data.
+    ''' </summary>
+    Public Sub DfileRead(ByVal fxx As String, ByRef kh As Integer)
+        kh = -1
+        Try
+            Dim sr As New System.IO.StreamReader(fxx)
+            sr.Close()
+        Catch
+            MsgBox("入力データファイルが開けません！", , "オープンエラー")
+            Return
+        End Try
+        Try
+            DfileInputU(fxx, kh)
+        Catch ex As Exception
+            kh = -1
+            MsgBox("入力データファイルを読み込めません！", , "ファイルエラー")
+        End Try
     End Sub
 
     ''' <summary>
@@ -2172,9 +2194,8 @@ Module FEM2Com
     End Sub
 
     ''' <summary>
-    ''' Same merge for nodal loads, but only components greater than zero in a later record replace
-    ''' the first record's value. Zero or negative later components are dropped along with their
-    ''' record.
+    ''' Same merge for nodal loads: each nonzero component of a later record replaces the first
+    ''' record's value. Zero later components are dropped along with their record.
     ''' </summary>
     Public Sub ForceDupCheck(ByRef nd As Integer)
         Dim i, k, j, n As Integer
@@ -2187,7 +2208,7 @@ Module FEM2Com
                         nd += 1
                         dup(j) = -1
                         For k = 1 To Ndim
-                            If Force(j, k) > 0 Then
+                            If Force(j, k) <> 0 Then
                                 Force(i, k) = Force(j, k)
                             End If
                         Next
@@ -2310,6 +2331,35 @@ Module FEM2Com
                 End Select
             Next
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Sizes every model array to the current counts, Ndim and Mprop, in the shapes DfileInputU
+    ''' gives them. Rows and columns that the old and new sizes share keep their values, and new
+    ''' ones are zero.
+    ''' </summary>
+    Public Sub ModelResize()
+        ReDim Preserve NumMat(Nelem)
+        ReDim Preserve X(Npoint)
+        ReDim Preserve Y(Npoint)
+        ReDim Preserve Nrest(Nbound)
+        ReDim Preserve KPforce(Nforce)
+        ReDim Preserve XFA(NforceA)
+        ReDim Preserve YFA(NforceA)
+        ReDim Preserve Pnorm(Nsurf)
+        ReDim Preserve Ptang(Nsurf)
+        ReDim Preserve Nsrest(Nslope)
+        ReDim Preserve SAngle(Nslope)
+        Resize2(NNelem, Nelem, 8)
+        Resize2(Jdirect, Nbound, Ndim)
+        Resize2(Vdirect, Nbound, Ndim)
+        Resize2(DataMat, Nmat, Mprop)
+        Resize2(Force, Nforce, Ndim)
+        Resize2(ForceA, NforceA, Ndim)
+        Resize2(KPsurf, Nsurf, 3)
+        Resize2(KPspring, Nspring, 2)
+        Resize2(Cspring, Nspring, 3)
+        Resize2(Fspring, Nspring, 3)
     End Sub
 
     ''' <summary>
@@ -2673,6 +2723,23 @@ Module FEM2Com
         End Select
         dist = Math.Sqrt(mx * mx + my * my)
         theta = sign * 3.0 * dist / 50.0
+    End Sub
+
+    ''' <summary>
+    ''' ReDim Preserve can't change the first dimension, so the shared part is copied into a new
+    ''' array of n + 1 by m + 1.
+    ''' </summary>
+    Private Sub Resize2(Of T)(ByRef a(,) As T, ByVal n As Integer, ByVal m As Integer)
+        Dim b(n, m) As T
+        Dim i, j As Integer
+        If a IsNot Nothing Then
+            For i = 0 To Math.Min(n, a.GetUpperBound(0))
+                For j = 0 To Math.Min(m, a.GetUpperBound(1))
+                    b(i, j) = a(i, j)
+                Next
+            Next
+        End If
+        a = b
     End Sub
 
     ''' <summary>
@@ -3158,14 +3225,14 @@ Module FEM2Com
     End Sub
 
     ''' <summary>
-    ''' Recent-file list: the new name goes in UFileB(0). A match in slots 2 to 6 moves to slot 1 by
+    ''' Recent-file list: the new name goes in UFileB(0). A match in slots 1 to 6 moves to slot 1 by
     ''' shifting the slots before it down by one. Otherwise every slot shifts down one and slot 6 is
     ''' dropped. The list is then saved.
     ''' </summary>
     Public Sub UFileAddB()
         Dim i As Integer
         Dim found As Integer = 0
-        For i = 2 To 6
+        For i = 1 To 6
             If UFileB(i) = UFileB(0) Then
                 For j As Integer = i - 1 To 0 Step -1
                     UFileB(j + 1) = UFileB(j)

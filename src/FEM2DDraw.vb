@@ -465,7 +465,7 @@ Public Class FEM2DDraw
         Exit Sub
     End Sub
     '   シェイプファンクション
-    Private Sub ShapeFuncS(ByVal s As Single, ByVal t As Single, ByRef shapeb() As Single)
+    Friend Shared Sub ShapeFuncS(ByVal s As Single, ByVal t As Single, ByRef shapeb() As Single)
         ' Quadratic 8-node serendipity shape functions. Nodes run corner, mid-side, corner and so
         ' on, anticlockwise from (s,t) = (-1,-1): node 2 is (0,-1), node 3 is (1,-1), node 5 is
         ' (1,1) and node 8 is (-1,0). Each function is 1 at its own node and 0 at the other seven.

@@ -1579,8 +1579,10 @@ LAST:
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click ' 貼り付け
         PasteTreat()
+        KdataChange = 1 : Kchange = 1
     End Sub
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click ' 取り消し
         CancelTreat()
+        KdataChange = 1 : Kchange = 1
     End Sub
 End Class

@@ -289,11 +289,12 @@ Public Class FEM2Dat6
     ''' XYPlane sets Cx, Cy and Rlen, which MeshCalcL and PosTrans read. DataSize must run before
     ''' MeshCalcL.
     ''' </summary>
-    Private Sub MeshGene()
-        Dim xyb, i As Integer
+    Private Sub MeshGene(ByRef xyb As Integer)
+        Dim i As Integer
         XYPlane(xyb)
         If xyb < 0 Then
             Me.Close()
+            Exit Sub
         End If
         DataSize()
         MeshCalcL()
@@ -510,7 +511,8 @@ Public Class FEM2Dat6
         stfile.WriteLine(MeshStd)
         stfile.WriteLine(Fsum)
         stfile.Close()
-        MeshGene()
+        MeshGene(kh)
+        If kh < 0 Then Exit Sub
         ' PlaneCheck has already shown its own message by the time this second one appears.
         PlaneCheck(kh)
         If kh < 0 Then

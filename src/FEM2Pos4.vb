@@ -1114,8 +1114,6 @@ Public Class FEM2Pos4
         ' Val gives 0 for invalid text, which draws the displaced shape on top of the structure.
         DispRatio = Val(TextBox2.Text)        '   新設定
 
-        AxisSet(Tdisp)                        '   Draw.vb
-
         KmouseDrag = 0
         InitFlag = 0
         KparamChange = 1

@@ -5,13 +5,13 @@ Public Class FEM2Post
         Dim sr As System.IO.StreamReader
 
         Select Case Ntype
-            Case 1  '４節点アイソパラメトリック要素（軸対称）
+            Case 1  '８節点アイソパラメトリック要素（平面応力）
                 Nrow = 11
-            Case 2  '４節点アイソパラメトリック要素（平面応力・ひずみ）
+            Case 2  '８節点アイソパラメトリック要素（平面歪み）
                 Nrow = 12
-            Case 3  '８節点アイソパラメトリック要素（3次元）
-                Nrow = 13
-            Case 4  '６節点アイソパラメトリック要素（平板の曲げ）
+            Case 3  '８節点アイソパラメトリック要素（板の曲げ）
+                Nrow = 14
+            Case 4  '８節点アイソパラメトリック要素（軸対称体）
                 Nrow = 12
         End Select
         sr = New System.IO.StreamReader(Fy)
@@ -306,7 +306,7 @@ Public Class FEM2Post
         If KfileOK > 0 Then
             fx = SaveFileDialog1.FileName
             'ファイルをコピーする
-            fbuf = DirOpen & "ResFileBuf.dat"
+            fbuf = DirOpen & "\ResFileBuf.dat"
             Call ResFileMakeU(Fy, fbuf, kind, nx)
             ' File.Copy without the overwrite flag throws if the target exists, so any existing
             ' file is deleted first.
