@@ -63,8 +63,15 @@ Public Class FEM2Dat1
         Nspringb = Nspring
         Nslopeb = Nslope
         KdataChange = 1
-        ' An open drawing window loops over KE1..KE2, which must stay within Nelem.
-        If Nelem > 0 Then Call Elem2DPrep()
+        ' An open drawing window loops over KE1..KE2, which must stay within Nelem. The element
+        ' rows may still name nodes beyond a lowered Npoint here, so the extent isn't taken.
+        ReDim KdrawElem(Nelem)
+        For i = 1 To Nelem
+            KdrawElem(i) = 1
+        Next
+        KE1 = 1
+        KE2 = Nelem
+        Call OutSideCheck()
         Dim f As New FEM2Dat2
         f.Show()
         Me.Close()

@@ -90,6 +90,8 @@ Public Module Ui
         KdataChange = 0 : KnewUFileB = 0
         Ntype = 0 : Npoint = 0 : Nelem = 0 : Nbound = 0 : Nmat = 0 : Nforce = 0 : NforceA = 0
         Nsurf = 0 : Nspring = 0 : Nslope = 0 : KindGrav = 0 : KindRevF = 0
+        Erase NNelem, NumMat, X, Y, Nrest, Jdirect, Vdirect, DataMat, KPforce, Force, ForceA, XFA, YFA
+        Erase KPsurf, Pnorm, Ptang, KPspring, Cspring, Fspring, Nsrest, SAngle
         If Directory.Exists(Work) Then Directory.Delete(Work, True)
         Directory.CreateDirectory(Work)
         Dim src As String = Path.Combine(Path.GetDirectoryName(GetType(Ui).Assembly.Location), "data")
