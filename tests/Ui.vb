@@ -67,7 +67,8 @@ Public Module Ui
             ElseIf Handlers.ContainsKey(n) AndAlso f.Modal Then
                 Dim h As Action(Of Form) = Handlers(n)
                 Handlers.Remove(n)
-                h(f)
+                ' Run from the form's own loop, so that the message boxes it raises get answered.
+                f.BeginInvoke(New Action(Sub() h(f)))
             End If
         Next
     End Sub
