@@ -5,7 +5,7 @@ Imports System.Threading
 ''' <summary>
 ''' Runs the tests' Windows Forms work on one thread, as the program runs it, and answers what
 ''' would block: every message box is closed with Answer (its texts kept in Boxes), and a modal
-''' form whose type name is in Handlers is handed to its handler once.
+''' form whose type name holds a key of Handlers is handed to that handler once.
 ''' </summary>
 Public Module Ui
     Public Answer As MsgBoxResult = MsgBoxResult.Yes
@@ -64,9 +64,10 @@ Public Module Ui
                 Boxes.Add(s)
                 f.DialogResult = CType(Answer, DialogResult)
                 f.Close()
-            ElseIf Handlers.ContainsKey(n) AndAlso f.Modal Then
-                Dim h As Action(Of Form) = Handlers(n)
-                Handlers.Remove(n)
+            ElseIf f.Modal AndAlso Handlers.Keys.Any(Function(k) n.Contains(k)) Then
+                Dim key As String = Handlers.Keys.First(Function(k) n.Contains(k))
+                Dim h As Action(Of Form) = Handlers(key)
+                Handlers.Remove(key)
                 ' Run from the form's own loop, so that the message boxes it raises get answered.
                 f.BeginInvoke(New Action(Sub() h(f)))
             End If
