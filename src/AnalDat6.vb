@@ -93,11 +93,6 @@ Public Class AnalDat6
         KindRevF = 0
         RevPS = 0
         AccGrav = 0
-        Nboundb = 0
-        Nforceb = 0
-        Nsurfb = 0
-        Nspringb = 0
-        Nslopeb = 0
         Call ModelResize()
         ReDim DataMat(Nmat, Mprop)
         NNelem = nn

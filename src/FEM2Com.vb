@@ -2336,7 +2336,7 @@ Module FEM2Com
     ''' <summary>
     ''' Sizes every model array to the current counts, Ndim and Mprop, in the shapes DfileInputU
     ''' gives them. Rows and columns that the old and new sizes share keep their values, and new
-    ''' ones are zero.
+    ''' ones are zero. The ...b counts are set equal to the counts.
     ''' </summary>
     Public Sub ModelResize()
         ReDim Preserve NumMat(Nelem)
@@ -2360,6 +2360,11 @@ Module FEM2Com
         Resize2(KPspring, Nspring, 2)
         Resize2(Cspring, Nspring, 3)
         Resize2(Fspring, Nspring, 3)
+        Nboundb = Nbound
+        Nforceb = Nforce
+        Nsurfb = Nsurf
+        Nspringb = Nspring
+        Nslopeb = Nslope
     End Sub
 
     ''' <summary>

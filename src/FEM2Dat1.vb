@@ -57,11 +57,6 @@ Public Class FEM2Dat1
         End If
         Ngaus = 3
         Call ModelResize()
-        Nboundb = Nbound
-        Nforceb = Nforce
-        Nsurfb = Nsurf
-        Nspringb = Nspring
-        Nslopeb = Nslope
         KdataChange = 1
         ' An open drawing window loops over KE1..KE2, which must stay within Nelem. The element
         ' rows may still name nodes beyond a lowered Npoint here, so the extent isn't taken.

@@ -50,7 +50,6 @@ Public Class FEM2Dat3
             End If
         Next
         Call BoundDupCheck(nd)
-        Nboundb = Nbound
         KdataChange = 1
         MsgBox(LTrim(Str(nb)) & "節点を固定しました。" & Cr & "入力データファイルへの保存が必要です!", MsgBoxStyle.OkOnly, "固定境界の一括設定終了")
         Me.Close()

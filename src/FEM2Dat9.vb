@@ -157,11 +157,6 @@ Public Class FEM2Dat9
         Call SpringDupCheck(nd)
         If Ntype <> 3 Then Call SpringCheck2()
         Call SlopeDupCheck(nd)
-        Nboundb = Nbound
-        Nforceb = Nforce
-        Nsurfb = Nsurf
-        Nspringb = Nspring
-        Nslopeb = Nslope
         KdataChange = 1
         MsgBox("構造を合成しました。" & Cr & "節点数 =" & Str(Npoint) & "    要素数 =" & Str(Nelem) & Cr & "入力データファイルへの保存が必要です!", MsgBoxStyle.OkOnly, "構造の合成終了")
         Me.Close()

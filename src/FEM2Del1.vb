@@ -139,11 +139,6 @@ Public Class FEM2Del1
         Next
         NforceA = nb
         Call ModelResize()
-        Nboundb = Nbound
-        Nforceb = Nforce
-        Nsurfb = Nsurf
-        Nspringb = Nspring
-        Nslopeb = Nslope
         KdataChange = 1
         ' An open drawing window loops over KE1..KE2, which must stay within Nelem.
         Call Elem2DPrep()
