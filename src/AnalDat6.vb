@@ -113,7 +113,12 @@ Public Class AnalDat6
                 bak = System.IO.Path.ChangeExtension(fx, ".bak")
                 System.IO.File.Copy(fx, bak, True)
             End If
-            Call DfileOutU(fx)
+            Try
+                Call DfileOutU(fx)
+            Catch ex As Exception
+                MsgBox("データファイルに書き込めません！", , "ファイルエラー")
+                Exit Sub
+            End Try
             Call FileStored(fx)
             Close()
             Exit Sub

@@ -621,7 +621,6 @@ Public Class FEM2DDraw
         GR.DrawString(Title, Fontp, Brush, 20, 20)
         ' Prints the whole bitmap scaled to 600 × 450, without the on-screen zoom or pan.
         GR.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
-        GR.Dispose()
     End Sub
 
     Private Sub FEM2DDraw_Activated(sender As Object, e As EventArgs) Handles Me.Activated

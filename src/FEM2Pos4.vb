@@ -994,8 +994,6 @@ Public Class FEM2Pos4
         grs.DrawString(strb, font2, myname, 20.0F, 60.0F)
         ' The picture is printed at 600 by 450 whatever the window size.
         grs.DrawImage(PictureBox1.Image, 20, 80, 600, 450)
-
-        grs.Dispose()
     End Sub
 
     Private Sub FEM2Pos4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

@@ -629,8 +629,6 @@ Public Class FEM2Pos6
         ' Always printed at 600x450, whatever the on-screen box size.
         g.DrawImage(PictureBox1.Image, 20, 100, 600, 450)
 
-        g.Dispose()
-
     End Sub
     Private Sub FEM2Pos6_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         ' &H1B is Escape. KeyPreview lets the form see it whichever control has focus.

@@ -68,6 +68,26 @@ Public Class DrawTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' コピー印刷 goes to the default printer; .ci/run sets up CUPS with a PDF printer, which
+    ''' writes the page to ~/PDF.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintSendsThePageToThePrinter()
+        Ui.Run(Sub()
+                   Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+                   Directory.CreateDirectory(pdf)
+                   Dim start As DateTime = DateTime.Now.AddSeconds(-1)
+                   Dim printed As Func(Of Boolean) = Function() Directory.GetFiles(pdf).Any(Function(f) File.GetLastWriteTime(f) >= start)
+                   Draw().Button1.PerformClick()
+                   For i As Integer = 1 To 300
+                       If printed() Then Exit For
+                       Threading.Thread.Sleep(100)
+                   Next
+                   Assert.True(printed())
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub RightClickAddsANodalLoadToThePickedElement()
         Ui.Run(Sub()
