@@ -150,21 +150,14 @@ Public Class AnalDat6
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim dlg As FileDialog
+        Dim fx As String
 
-        KfileOK = 0
         If Kind = 1 Then
-            dlg = SaveFileDialog1
+            fx = FileAsk(SaveFileDialog1, TextBox1.Text)
         Else
-            dlg = OpenFileDialog1
+            fx = FileAsk(OpenFileDialog1, TextBox1.Text)
         End If
-        dlg.Filter = "すべてのファイル(*.*)|*.*|データファイル(*.dat)|*.dat"
-        dlg.FilterIndex = 2
-        dlg.FileName = TextBox1.Text
-        dlg.ShowDialog()
-        If KfileOK > 0 Then
-            TextBox1.Text = dlg.FileName
-        End If
+        If fx <> "" Then TextBox1.Text = fx
     End Sub
 
     Private Sub AnalDat6_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -36,15 +36,10 @@ Public Class FEM2Calc
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim s As String = ""
+        Dim s As String = FileAsk(OpenFileDialog1, Fm)
 
-        KfileOK = 0
-        OpenFileDialog1.Filter = "すべてのファイル(*.*)|*.*|データファイル(*.dat)|*.dat"
-        OpenFileDialog1.FilterIndex = 2
-        OpenFileDialog1.FileName = Fm
-        OpenFileDialog1.ShowDialog()
-        If KfileOK > 0 Then
-            Fm = OpenFileDialog1.FileName
+        If s <> "" Then
+            Fm = s
             TextBox1.Text = Fm
             Call FileName(Fm, s)
             Fy = s & ".rep"

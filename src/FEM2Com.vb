@@ -2194,6 +2194,20 @@ Module FEM2Com
     End Sub
 
     ''' <summary>
+    ''' Opens dlg on the name fxx with the data-file filter and gives the chosen name, or "" when
+    ''' the dialog is cancelled: the caller's FileOk handler sets KfileOK = 1.
+    ''' </summary>
+    Public Function FileAsk(ByVal dlg As FileDialog, ByVal fxx As String) As String
+        KfileOK = 0
+        dlg.Filter = "すべてのファイル(*.*)|*.*|データファイル(*.dat)|*.dat"
+        dlg.FilterIndex = 2
+        dlg.FileName = fxx
+        dlg.ShowDialog()
+        If KfileOK > 0 Then Return dlg.FileName
+        Return ""
+    End Function
+
+    ''' <summary>
     ''' Same merge for nodal loads: each nonzero component of a later record replaces the first
     ''' record's value. Zero later components are dropped along with their record.
     ''' </summary>

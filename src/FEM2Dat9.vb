@@ -167,14 +167,9 @@ Public Class FEM2Dat9
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        KfileOK = 0
-        OpenFileDialog1.Filter = "すべてのファイル(*.*)|*.*|データファイル(*.dat)|*.dat"
-        OpenFileDialog1.FilterIndex = 2
-        OpenFileDialog1.FileName = TextBox1.Text
-        OpenFileDialog1.ShowDialog()
-        If KfileOK > 0 Then
-            TextBox1.Text = OpenFileDialog1.FileName
-        End If
+        Dim s As String = FileAsk(OpenFileDialog1, TextBox1.Text)
+
+        If s <> "" Then TextBox1.Text = s
     End Sub
 
     Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk

@@ -55,6 +55,26 @@ Public Class CalcTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Choosing the data file also names its result file.
+    ''' </summary>
+    <Fact>
+    Public Sub ChosenDataFileNamesItsResultFile()
+        Ui.Run(Sub()
+                   Dim m As FEM2Menu = Menu()
+                   m.MenuCal.PerformClick()
+                   Dim f As FEM2Calc = Opened(Of FEM2Calc)()
+                   Handlers("DialogForm") = Sub(d As Form)
+                                                f.OpenFileDialog1.FileName = Data("plate.dat")
+                                                KfileOK = 1
+                                                d.Close()
+                                            End Sub
+                   f.Button3.PerformClick()
+                   Assert.Equal(Data("plate.dat"), f.TextBox1.Text)
+                   Assert.Equal(Path.Combine(Work, "plate.rep"), f.TextBox2.Text)
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub CantileverDeflectsAsABeam()
         Ui.Run(Sub()
