@@ -2378,6 +2378,7 @@ Public Class FEM2DDraw2
 
         MsgBox("データ変更を終了しました。", , "処理終了")
         KmouseDchange = 1
+        KdataChange = 1
         Me.Close()
 
     End Sub

@@ -777,17 +777,17 @@ Public Class FEM2Dat2
     Private Sub PasteTreat() ' 貼り付け処理
         Dim Ia, Nd, Ir, Nrow, Nline, Jf, I2, Jc, Ncol, J0, I0, Jh As Integer
         Dim Lines(), Items() As String
-        ' Line feeds are removed and lines are split on carriage return, so both CR LF and CR line
-        ' ends work. Columns are split on tab or comma, which covers the grid's own copy and
-        ' comma-separated text.
-        Dim SepRow() As Char = {ControlChars.Cr}
+        ' CR LF and CR are turned into line feeds and lines are split on line feed, so CR LF, CR
+        ' and LF line ends all work. Columns are split on tab or comma, which covers the grid's
+        ' own copy and comma-separated text.
+        Dim SepRow() As Char = {ControlChars.Lf}
         Dim SepCol() As Char = {ControlChars.Tab, ","c}
 
         If Not Clipboard.GetDataObject().GetDataPresent(DataFormats.Text) Then
             MsgBox("クリップボードのデータ形式が違います！", MsgBoxStyle.OkOnly, "データエラー")
             Exit Sub
         End If
-        Lines = Clipboard.GetText().Replace(vbLf, "").Split(SepRow)
+        Lines = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(SepRow)
         Nline = Lines.Length
         ' A final line break leaves an empty last entry that would otherwise paste as a blank row.
         If Lines(Nline - 1) = "" Then Nline -= 1

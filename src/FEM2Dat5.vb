@@ -339,6 +339,7 @@ Public Class FEM2Dat5
         If myAnswer = MsgBoxResult.Yes Then
             '座標位置荷重をコモンに追加する
             FADatSet2()
+            FEM2Com.KdataChange = 1
             MsgBox("新しい座標値荷重を入力データに追加しました。" & FEM2Com.Cr & "入力データファイルへの保存が必要です!", MsgBoxStyle.OkOnly, _
                 "矩形分布荷重の換算処理終了")
         End If

@@ -52,7 +52,7 @@ Partial Class FEM2Dat6
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(251, 12)
         Me.Label1.TabIndex = 16
-        Me.Label1.Text = "矩形分布荷重を座標位置荷重に変換設定します。"
+        Me.Label1.Text = "円形分布荷重を座標位置荷重に変換設定します。"
         '
         'Label3
         '

@@ -437,8 +437,8 @@ Public Class FEM2Dat6
     End Sub
     ''' <summary>
     ''' Cx is the unit vector C→A and Cy the unit vector C→B. For example, C(0,0), A(2,0), B(0,2)
-    ''' gives Cx=(1,0), Cy=(0,1), Rlen=2. |CA| and |CB| must agree within 1e−4 relative; otherwise
-    ''' kh is −1 and Rlen keeps its previous value.
+    ''' gives Cx=(1,0), Cy=(0,1), Rlen=2. |CA| must not be 0 and |CB| must agree with it within 1e−4
+    ''' relative; otherwise kh is −1 and Rlen keeps its previous value.
     ''' </summary>
     Private Sub XYPlane(ByRef kh As Integer)
         Dim dx, dy, dist1, dist2 As Single
@@ -455,7 +455,7 @@ Public Class FEM2Dat6
         kh = 0
         Dim diff As Single
         diff = Math.Abs(dist1 - dist2) / dist1
-        If diff > 0.0001 Then
+        If diff > 0.0001 Or dist1 = 0 Then
             MsgBox("点座標が正しく設定されていません！", , "設定エラー")
             kh = -1
             Exit Sub
@@ -522,8 +522,9 @@ Public Class FEM2Dat6
         ' On No, the input data is left unchanged.
         If MsgBox("新しい座標値荷重を入力データに追加しますか？", MsgBoxStyle.YesNo, "計算終了確認") = MsgBoxResult.Yes Then
             FADatSet2()
+            KdataChange = 1
             MsgBox("新しい座標値荷重を入力データに追加しました。" & Cr & _
-                "入力データファイルへの保存が必要です!", , "矩形分布荷重の換算処理終了")
+                "入力データファイルへの保存が必要です!", , "円形分布荷重の換算処理終了")
         End If
         Me.Close()
     End Sub

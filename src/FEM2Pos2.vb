@@ -118,9 +118,11 @@ Public Class FEM2Pos2
         Dim s As String
         Kv = Kvalue
         StressRead()
-        n = NNelem(KE1, 1)
-        Vmax = Sval(n) : Vmin = Sval(n)
+        ' The extremes are taken over the drawn elements only, from a node of the first of them.
+        n = 0
         For ie = KE1 To KE2
+            If KdrawElem(ie) <= 0 Then Continue For
+            If n = 0 Then n = NNelem(ie, 1) : Vmax = Sval(n) : Vmin = Sval(n)
             For j = 1 To 8
                 n = NNelem(ie, j)
                 If Sval(n) > Vmax Then Vmax = Sval(n)

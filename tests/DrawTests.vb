@@ -26,7 +26,7 @@ Public Class DrawTests
     ''' <summary>
     ''' A left drag over the model rectangle x1..x2, y1..y2, with Ctrl held when ctrl is set.
     ''' </summary>
-    Private Shared Sub Drag(ByVal d As FEM2DDraw, ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single, ByVal ctrl As Boolean)
+    Friend Shared Sub Drag(ByVal d As FEM2DDraw, ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single, ByVal ctrl As Boolean)
         If ctrl Then Invoke(d, "FEM2DDraw_KeyDown", d, New KeyEventArgs(Keys.ControlKey Or Keys.Control))
         Mouse(d, "Down", MouseButtons.Left, At(x1, y2))
         Mouse(d, "Move", MouseButtons.Left, At(x2, y1))
@@ -111,6 +111,14 @@ Public Class DrawTests
                    Assert.Equal(6, Nbound)
                    Assert.Equal({0, 1, 6, 9, 5, 8, 13}, Nrest)
                    Assert.Equal(1, Jdirect(6, 2))
+                   ' The bulk delete of the fixed end's restraints marks the model changed.
+                   Assert.Equal(0, KdataChange)
+                   Drag(d, -0.1, -0.1, 0.1, 2.1, True)
+                   Handlers("FEM2DDraw2") = Sub(f As Form) CType(f, FEM2DDraw2).Button3.PerformClick()
+                   Opened(Of FEM2DDraw1)().RadioButton2.Checked = True
+                   Opened(Of FEM2DDraw1)().Button1.PerformClick()
+                   Assert.Equal({0, 5, 8, 13}, Nrest.Take(Nbound + 1))
+                   Assert.Equal(1, KdataChange)
                End Sub)
     End Sub
 

@@ -130,6 +130,7 @@ Public Class EditTests
                    Assert.Equal({0, 0.75F, 0.75F, 1.25F, 1.25F}, XFA)
                    Assert.Equal({0, 0.75F, 1.25F, 0.75F, 1.25F}, YFA)
                    Assert.Equal(1.0F, ForceA(4, 1))
+                   Assert.Equal(1, KdataChange)
                End Sub)
     End Sub
 
@@ -139,6 +140,14 @@ Public Class EditTests
                    Dim m As FEM2Menu = Model("plate.dat")
                    m.MenuItem6.PerformClick()
                    Dim f As FEM2Dat6 = Opened(Of FEM2Dat6)()
+                   Assert.Contains("円形分布荷重", f.Label1.Text)
+                   ' Points left at 0 are refused like unequal radii: the message and the form closes.
+                   f.Button1.PerformClick()
+                   Assert.Contains("点座標が正しく設定されていません！", Boxes.Last())
+                   Assert.False(f.Visible)
+                   Boxes.Clear()
+                   m.MenuItem6.PerformClick()
+                   f = Opened(Of FEM2Dat6)()
                    f.TextBox1.Text = "1.5" : f.TextBox2.Text = "1"
                    f.TextBox4.Text = "1" : f.TextBox5.Text = "1.8"
                    f.TextBox7.Text = "1" : f.TextBox8.Text = "1"
@@ -153,6 +162,8 @@ Public Class EditTests
                    f.Button1.PerformClick()
                    Assert.Equal(4, NforceA)
                    Assert.Equal(1.0F, Enumerable.Range(1, 4).Sum(Function(i) ForceA(i, 1)), 4)
+                   Assert.Contains("円形分布荷重の換算処理終了", Boxes.Last())
+                   Assert.Equal(1, KdataChange)
                End Sub)
     End Sub
 

@@ -81,10 +81,25 @@ Public Class InputTests
     End Sub
 
     <Fact>
-    Public Sub PastedMaterialIsKept()
+    Public Sub PastedRowsAreKeptAndUndone()
         Ui.Run(Sub()
                    Dim m As FEM2Menu = Menu()
                    ReadModel(m, "cant.dat")
+                   ' Nodes 1 and 2, copied by the grid itself, pasted at node 3, then undone.
+                   Counts(m)
+                   Dim n As FEM2Dat2 = Opened(Of FEM2Dat2)()
+                   n.Button1.PerformClick()
+                   n.DataGrid1.ClearSelection()
+                   For Each c As DataGridViewCell In {n.DataGrid1(1, 0), n.DataGrid1(2, 0), n.DataGrid1(1, 1), n.DataGrid1(2, 1)}
+                       c.Selected = True
+                   Next
+                   n.Button4.PerformClick()
+                   n.DataGrid1.CurrentCell = n.DataGrid1(1, 2)
+                   n.Button5.PerformClick()
+                   Assert.Equal({0, 0, 2.5F, 0}, {X(3), Y(3), X(4), Y(4)})
+                   n.Button6.PerformClick()
+                   Assert.Equal({5.0F, 0, 7.5F, 0}, {X(3), Y(3), X(4), Y(4)})
+                   n.Close()
                    m.MenuOpt2.PerformClick()
                    m.MenuOpt3.PerformClick()
                    Counts(m)

@@ -53,13 +53,25 @@ Public Class PostTests
     <Fact>
     Public Sub PlateContourTakesItsOwnColumn()
         Ui.Run(Sub()
-                   Dim m As FEM2Menu = Analysed("plate.dat")
+                   Dim m As FEM2Menu = Menu()
+                   DfileInputU(Data("plate.dat"))
+                   ' The load moved off the centre to node 12 (element 2), so the plate's halves differ.
+                   KPforce(1) = 12
+                   CalcTests.Analyse(m, "run.dat")
                    Post(m.MenuContour)
                    Assert.True(Opened(Of FEM2Pos1)().RadioButton11.Visible)
                    Dim rows As List(Of Single()) = CalcTests.Block("＊＊ 節点応力の出力 ＊＊")
                    Dim f As FEM2Pos2 = Contour(7)
                    Assert.Contains("σmax(裏)", f.Label1.Text)
                    Assert.Contains("最小＝" & Str(rows.Min(Function(r) r(7))), f.Label1.Text)
+                   ' A zoom on elements 1 and 3 leaves element 2 between them undrawn; the extremes
+                   ' then come from the drawn elements' nodes, at x ≤ 1.
+                   m.MenuFile5.PerformClick()
+                   DrawTests.Drag(Opened(Of FEM2DDraw)(), -0.05, -0.05, 1.05, 2.05, False)
+                   Assert.Equal({0, 1, 0, 1, 0}, KdrawElem)
+                   rows = rows.Where(Function(r) X(CInt(r(0))) <= 1).ToList()
+                   f = Contour(7)
+                   Assert.Contains("最大＝" & Str(rows.Max(Function(r) r(7))) & "    最小＝" & Str(rows.Min(Function(r) r(7))), f.Label1.Text)
                End Sub)
     End Sub
 

@@ -4,8 +4,8 @@ Imports System.Threading
 
 ''' <summary>
 ''' Runs the tests' Windows Forms work on one thread, as the program runs it, and answers what
-''' would block: every message box is closed with Answer (its texts kept in Boxes), and a modal
-''' form whose type name holds a key of Handlers is handed to that handler once.
+''' would block: every message box is closed with Answer (its title and texts kept in Boxes),
+''' and a modal form whose type name holds a key of Handlers is handed to that handler once.
 ''' </summary>
 Public Module Ui
     Public Answer As MsgBoxResult = MsgBoxResult.Yes
@@ -57,7 +57,7 @@ Public Module Ui
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Dim n As String = f.GetType().Name
             If n.Contains("MessageBox") Then
-                Dim s As String = ""
+                Dim s As String = f.Text & "|"
                 For Each fi As FieldInfo In f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
                     If fi.FieldType Is GetType(String) Then s &= CStr(fi.GetValue(f)) & "|"
                 Next
