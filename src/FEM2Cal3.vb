@@ -1577,7 +1577,7 @@ Public Class FEM2Cal3
     ''' 1: node 1 (−1,−1), node 2 (0,−1), node 3 (1,−1), node 4 (1,0), node 5 (1,1), node 6 (0,1),
     ''' node 7 (−1,1), node 8 (−1,0).
     ''' </summary>
-    Private Sub ShapeFunc(ByVal s As Double, ByVal t As Double)
+    Friend Shared Sub ShapeFunc(ByVal s As Double, ByVal t As Double)
         Dim as2, as4, at2, at4, st2, st4, sx, tx As Double
         sx = s * 2.0
         tx = t * 2.0

@@ -4,34 +4,6 @@
 ''' </summary>
 Public Class FEM2Vol
 
-    ''' <summary>
-    ''' 8-node shape functions and their derivatives at (s, t) into Shape, Ds and Dt.
-    ''' </summary>
-    Private Sub ShapeDeriv(ByVal s As Double, ByVal t As Double)
-        Dim sn() As Double = {0, -1, 0, 1, 1, 1, 0, -1, -1}
-        Dim tn() As Double = {0, -1, -1, -1, 0, 1, 1, 1, 0}
-        Dim i As Integer
-        Dim a, b As Double
-        For i = 1 To 8
-            a = 1 + s * sn(i)
-            b = 1 + t * tn(i)
-            If i Mod 2 = 1 Then
-                ' Corners: (1 + s·si)(1 + t·ti)(s·si + t·ti − 1) / 4.
-                Shape(i) = a * b * (s * sn(i) + t * tn(i) - 1) / 4
-                Ds(i) = sn(i) * b * (2 * s * sn(i) + t * tn(i)) / 4
-                Dt(i) = tn(i) * a * (s * sn(i) + 2 * t * tn(i)) / 4
-            ElseIf sn(i) = 0 Then
-                Shape(i) = (1 - s * s) * b / 2
-                Ds(i) = -s * b
-                Dt(i) = tn(i) * (1 - s * s) / 2
-            Else
-                Shape(i) = a * (1 - t * t) / 2
-                Ds(i) = sn(i) * (1 - t * t) / 2
-                Dt(i) = -t * a
-            End If
-        Next
-    End Sub
-
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim kh, num, ie, i, j, k, m, node As Integer
         Dim d1, d2, d3, d4, r, dj, v, vol, wgt As Double
@@ -48,7 +20,7 @@ Public Class FEM2Vol
             m = NumMat(ie)
             For i = 1 To 3
                 For j = 1 To 3
-                    Call ShapeDeriv(pg(i), pg(j))
+                    Call FEM2Cal3.ShapeFunc(pg(i), pg(j))
                     d1 = 0 : d2 = 0 : d3 = 0 : d4 = 0 : r = 0
                     For k = 1 To 8
                         node = NNelem(ie, k)
