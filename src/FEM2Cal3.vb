@@ -1096,10 +1096,12 @@ Public Class FEM2Cal3
         ' gives d1 = 2, d4 = 1 and dj = 2, so the reference square of area 4 maps to 8.
         dj = d1 * d4 - d2 * d3
         ' A zero or negative value means a distorted element or nodes not in counterclockwise
-        ' order (node 1 first, as in ShapeFunc). The program ends here.
+        ' order (node 1 first, as in ShapeFunc). The result file written so far is closed and the
+        ' program ends here.
         If dj <= 0.0 Then
             sx = "計算実行エラー"
             MsgBox("要素" & LTrim(Str(ie)) & "（ガウス点" & LTrim(Str(kg)) & "）でヤコビアン面積が負か０になりました。", , sx)
+            SwK.Close()
             End
             Exit Sub
         End If
@@ -1313,7 +1315,9 @@ Public Class FEM2Cal3
         Call TimConv(sws, rto)
         sbuf = "残り " + sws
         gr.Clear(Color.White)
-        gr.DrawString(sbuf, New Font("ＭＳ ゴシック", 9), Brushes.Black, 1, 1)
+        Dim fnt As New Font("ＭＳ ゴシック", 9)
+        gr.DrawString(sbuf, fnt, Brushes.Black, 1, 1)
+        fnt.Dispose()
         gr.Dispose()
     End Sub
 
@@ -1939,6 +1943,8 @@ Public Class FEM2Cal3
                 kcnt = 0
             End If
         Next ii
+        fnt.Dispose()
+        br.Dispose()
         gr.Dispose()
     End Sub
 
@@ -2015,6 +2021,8 @@ Public Class FEM2Cal3
         '########################################################################
         '#   SUBROUTINE :    end of solver.                                     #
         '########################################################################
+        fnt.Dispose()
+        br.Dispose()
         gr.Dispose()
     End Sub
 
@@ -2506,6 +2514,8 @@ Public Class FEM2Cal3
             Call LoadSet()
             If KoutFA > 0 Then
                 SwK.Close()
+                fnt.Dispose()
+                br.Dispose()
                 gr.Dispose()
                 Me.Close()
                 Exit Sub
@@ -2652,6 +2662,8 @@ Public Class FEM2Cal3
             sbuf = sbuf + vbCrLf + FEM2Com.CalcRes
             MsgBox(sbuf, , "計算確認")
         End If
+        fnt.Dispose()
+        br.Dispose()
         gr.Dispose()
         Me.Close()
     End Sub

@@ -161,14 +161,14 @@ Module FEM2Com
     ''' Turns ratio = maximum displacement / model size into a magnification that makes the largest
     ''' drawn displacement about 5% of the model size, keeping only two or three leading digits. The
     ''' result is never below 1. Examples: ratio 0.001 gives 50, ratio 0.00004 gives 1200, ratio 0.1
-    ''' gives 1.
+    ''' gives 1, and so does no displacement at all (ratio 0, or NaN for a model of no size).
     ''' </summary>
     Public Sub AdjustRatio(ByRef ratio As Single)
         Dim n As Integer
         Dim r As Single = 0.05F / ratio
         ' Displacements already larger than 5% of the model are drawn at true scale rather than
         ' shrunk.
-        If r < 1 Then
+        If r < 1 Or Not ratio > 0 Then
             ratio = 1
             Return
         End If
@@ -489,6 +489,7 @@ Module FEM2Com
             Case 1
                 gr.DrawLine(pen, Xlower, Ylower, Xupper, Ylower)
         End Select
+        pen.Dispose()
     End Sub
 
     ''' <summary>
@@ -502,7 +503,7 @@ Module FEM2Com
         Dim sr As New System.IO.StreamReader(fxx)
         Do
             line = sr.ReadLine()
-        Loop Until line = "＊＊ 変位等の出力 ＊＊"
+        Loop Until line Is Nothing OrElse line = "＊＊ 変位等の出力 ＊＊"
         line = sr.ReadLine()
         Dim items() As String
         For i = 1 To Npoint
@@ -524,7 +525,7 @@ Module FEM2Com
         Dim sr As New System.IO.StreamReader(fxx)
         Do
             line = sr.ReadLine()
-        Loop Until line = "＊＊ 変位等の出力 ＊＊"
+        Loop Until line Is Nothing OrElse line = "＊＊ 変位等の出力 ＊＊"
         line = sr.ReadLine()
         Dim items() As String
         For i = 1 To Npoint
@@ -1720,6 +1721,7 @@ Module FEM2Com
         py = yb + 1
         gr.DrawString(aa, fnt, Brushes.White, px, py)
         gr.DrawString(aa, fnt, Brushes.Purple, xb, yb)
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
@@ -1914,8 +1916,8 @@ Module FEM2Com
                 End If
             Next
         Next
-        ' The second pass still accepts signed areas down to -tol, so points just outside an
-        ' element's edge are also assigned to it.
+        ' The second pass still accepts signed areas down to -tol, a tenth of the element's first
+        ' triangle, so points just outside an element's edge are also assigned to it.
         If ke = 0 Then
             For ie = 1 To Nelem
                 sumX = 0
@@ -1928,11 +1930,10 @@ Module FEM2Com
                 Next
                 sumX /= 8
                 sumY /= 8
-                AreaCalc(area, x1, y1, x2, y2, sumX, sumY)
+                AreaCalc(area, XE(1), YE(1), XE(2), YE(2), sumX, sumY)
                 tol = 0.1 * area
                 tx(3) = sumX
                 ty(3) = sumY
-                outside = 0
                 For side = 1 To 8
                     Select Case side
                         Case 1
@@ -1964,6 +1965,7 @@ Module FEM2Com
                     ty(1) = YE(n1)
                     tx(2) = XE(n2)
                     ty(2) = YE(n2)
+                    outside = 0
                     For iv = 1 To 3
                         x1 = tx(iv)
                         y1 = ty(iv)
@@ -2625,6 +2627,7 @@ Module FEM2Com
         If kind > 0 Then
             gr.DrawPolygon(Pens.Black, pts)
         End If
+        br.Dispose()
     End Sub
 
     ''' <summary>

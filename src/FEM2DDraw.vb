@@ -23,7 +23,7 @@ Public Class FEM2DDraw
         KE1 = 1 : KE2 = Nelem
         For n = 1 To Nelem : KdrawElem(n) = 1 : Next n
         Nstore += 1
-        InitFlag = 0
+        InitFlag = 0 : KspecR = 0
         InitDrawExe()
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
@@ -182,8 +182,8 @@ Public Class FEM2DDraw
 
         sx = GR.DpiX : sy = GR.DpiY : ydp = Yupper - Ylower : xdp = Xupper - Xlower
         Kax = KspecR
-        ' KspecR is set to -1 after a rectangle zoom, so from then on the centre line is not
-        ' drawn.
+        ' KspecR is set to -1 after a rectangle zoom, so the centre line is not drawn until the
+        ' whole model is drawn again.
         If Ntype = 4 And Kax >= 0 Then CenterLine(GR, Kaxis)
         ' With InitFlag = 0 the axis range is fitted again to elements KE1 to KE2. Otherwise the
         ' previous range is kept, so a plain redraw does not rescale.
@@ -397,6 +397,7 @@ Public Class FEM2DDraw
         KdispMStore(Nstore) = KdispMNum : KmouseEStore(Nstore) = KmouseElem : KsizeStore(Nstore) = KnumSize
         KRStore(Nstore) = KspecR : KdispBStore(Nstore) = KdispBound : KdispLStore(Nstore) = KdispLoad
         KdispSpStore(Nstore) = KdispSpring
+        fontS.Dispose() : fontSb.Dispose() : fontT.Dispose() : hou.Dispose() : numBrush.Dispose() : penR.Dispose()
         Application.DoEvents()
         Exit Sub
     End Sub
@@ -486,12 +487,14 @@ Public Class FEM2DDraw
         Select Case e.Button
             Case Windows.Forms.MouseButtons.Left
                 If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
-                    Xmb = e.X : Ymb = e.Y : Xmouse(1) = Xmb : Ymouse(1) = Ymb
+                    ' A click with no move is a frame of no size, not one left by an earlier drag.
+                    Xmb = e.X : Ymb = e.Y : Xmouse(1) = Xmb : Ymouse(1) = Ymb : Xmouse(2) = Xmb : Ymouse(2) = Ymb
                     KmouseDrag = 1
                 End If
             Case Windows.Forms.MouseButtons.Middle
                 If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
-                    Xm0 = e.X : Ym0 = e.Y
+                    ' The last preview point starts here too, so a release with no move pans by 0.
+                    Xm0 = e.X : Ym0 = e.Y : Xm1 = e.X : Ym1 = e.Y
                 End If
             Case Windows.Forms.MouseButtons.Right
                 ' Screen position to bitmap position: undo the pan, then the zoom. Example: e.X
@@ -521,11 +524,11 @@ Public Class FEM2DDraw
                     ' removes it. KmouseDrag = 2 means a frame is showing and must be erased
                     ' before the new one is drawn.
                     If KmouseDrag > 1 Then DrawFocusRect2() : KmouseDrag = 1
+                    ' Xmouse(1) and Ymouse(1) stay at the press point, so the frame runs from the
+                    ' smaller to the larger of each pair whichever way the mouse goes.
                     Xmb = e.X : Ymb = e.Y : Xmouse(2) = Xmb : Ymouse(2) = Ymb
-                    If Xmouse(1) > Xmouse(2) Then kc = Xmouse(1) : Xmouse(1) = Xmouse(2) : Xmouse(2) = kc
-                    If Ymouse(1) > Ymouse(2) Then kc = Ymouse(1) : Ymouse(1) = Ymouse(2) : Ymouse(2) = kc
-                    XYfocus.X = Xmouse(1) : XYfocus.Y = Ymouse(1)
-                    XYfocus.Width = Xmouse(2) - Xmouse(1) : XYfocus.Height = Ymouse(2) - Ymouse(1)
+                    XYfocus.X = Math.Min(Xmouse(1), Xmouse(2)) : XYfocus.Y = Math.Min(Ymouse(1), Ymouse(2))
+                    XYfocus.Width = Math.Abs(Xmouse(2) - Xmouse(1)) : XYfocus.Height = Math.Abs(Ymouse(2) - Ymouse(1))
                     DrawFocusRect2() : KmouseDrag = 2
                 End If
             End If
@@ -556,7 +559,9 @@ Public Class FEM2DDraw
 
         If e.Button = MouseButtons.Left Then
             Dim GR As Graphics = PictureBox1.CreateGraphics() : KG = 0
-            DrawFocusRect(GR) : x1 = Xmouse(1) : y1 = Ymouse(1) : x2 = Xmouse(2) : y2 = Ymouse(2)
+            ' MouseCalc2 and the searches take the smaller corner first.
+            DrawFocusRect(GR) : x1 = Math.Min(Xmouse(1), Xmouse(2)) : y1 = Math.Min(Ymouse(1), Ymouse(2))
+            x2 = Math.Max(Xmouse(1), Xmouse(2)) : y2 = Math.Max(Ymouse(1), Ymouse(2))
             ' The drag corners are converted the same way, from screen to bitmap pixels, before
             ' MouseCalc2.
             Xmouse(1) = (x1 - Xmove) / DrawRatio : Ymouse(1) = (y1 - Ymove) / DrawRatio
@@ -621,6 +626,7 @@ Public Class FEM2DDraw
         GR.DrawString(Title, Fontp, Brush, 20, 20)
         ' Prints the whole bitmap scaled to 600 × 450, without the on-screen zoom or pan.
         GR.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
+        Fontp.Dispose() : Brush.Dispose()
     End Sub
 
     Private Sub FEM2DDraw_Activated(sender As Object, e As EventArgs) Handles Me.Activated

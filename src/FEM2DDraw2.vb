@@ -1972,8 +1972,8 @@ Public Class FEM2DDraw2
             Next
         End If
 
-        ' Node 1 in the last row decides whether a new spring is appended; node 2 is read only
-        ' when it is.
+        ' Node 1 in the last row decides whether a new spring is appended; node 2, where the grid
+        ' has it, is read only when it is.
         Npin = Val(Dtx.Rows(Ndata)(1))
 
         If Npin > 0 Then
@@ -2008,7 +2008,8 @@ Public Class FEM2DDraw2
             Next
 
             KPspring(Npnew, 1) = Npin
-            KPspring(Npnew, 2) = Val(Dtx.Rows(Ndata)(2))
+            ' A plate's grid has no node 2 column; its column 2 is Kz.
+            If m > 1 Then KPspring(Npnew, 2) = Val(Dtx.Rows(Ndata)(2))
 
             For j1 = 1 To Ndim
                 kq = 2 * j1 + m - 1
@@ -2303,6 +2304,8 @@ Public Class FEM2DDraw2
         '      データ編集ルーチン
         '
 
+        ' Cleared first, so the notes that the spring displays write in it stay.
+        Label5.Text = ""
         If KDrawDatMod = 0 Then
             'データ変更前の簡易データの処理
             Select Case KmouseDset
@@ -2348,8 +2351,6 @@ Public Class FEM2DDraw2
                     Call SDatDispS()
             End Select
         End If
-
-        Label5.Text = ""
 
     End Sub
 

@@ -776,6 +776,7 @@ Public Class FEM2Dat2
     ''' </summary>
     Private Sub PasteTreat() ' 貼り付け処理
         Dim Ia, Nd, Ir, Nrow, Nline, Jf, I2, Jc, Ncol, J0, I0, Jh As Integer
+        Dim Vm As Single
         Dim Lines(), Items() As String
         ' CR LF and CR are turned into line feeds and lines are split on line feed, so CR LF, CR
         ' and LF line ends all work. Columns are split on tab or comma, which covers the grid's
@@ -849,6 +850,24 @@ Public Class FEM2Dat2
                 Nrow = Nslope - 1
                 Ncol = 2
         End Select
+        ' A store that deleted marked rows leaves the grid behind the arrays, so the grid is
+        ' rebuilt from them. The paste start moves up by the marked rows above it (a number below
+        ' 0 in column 1, or X = -999 for positional loads) and so stays on the row chosen.
+        If Nrow + 1 < Dtx.Rows.Count Then
+            For Ia = 0 To Inum - 1
+                Vm = Val(Dtx.Rows(Ia).Item(1))
+                If Vm < 0 And (KStage <> 5 Or Vm = -999) Then I0 -= 1
+            Next
+            Inum = I0
+            Select Case KStage
+                Case 2 : BDatDisp()
+                Case 4 : FDatDisp()
+                Case 5 : FADatDisp()
+                Case 6 : HDatDisp()
+                Case 7 : SpDatDisp()
+                Case 8 : SDatDisp()
+            End Select
+        End If
 
         ' The undo copy is taken from the grid before any pasted value is applied.
         ReDim DataBuf(Ncol, Nrow) ' 取り消し用に保存
@@ -1437,18 +1456,19 @@ Public Class FEM2Dat2
                 ' The Catch also covers a number too large for Integer.
                 Try
                     StrI = InputBox(Str1, "一括コピー", , -1, -1)
-                    If StrI = "" Then Exit Sub
+                    If StrI = "" Then Exit Do
                     Kj(1) = Val(StrI)
                 Catch
                     Exit Do
                 End Try
-                ' A negative source number ends the loop and goes on to redisplay.
+                ' A negative source number, like an empty answer or Cancel at any of the three
+                ' prompts, ends the loop and goes on to redisplay what the store and copies left.
                 If Kj(1) < 0 Then Exit Do ' 終了
 
                 Str1 = "次に、コピー先の開始" & StrB & "を入力してください。"
                 Try
                     StrI = InputBox(Str1, "一括コピー", , -1, -1)
-                    If StrI = "" Then Exit Sub
+                    If StrI = "" Then Exit Do
                     Nstart = Val(StrI) : Kj(2) = Nstart
                 Catch
                     Exit Do
@@ -1457,7 +1477,7 @@ Public Class FEM2Dat2
                 Str1 = "最後に、コピー先の終了" & StrB & "を入力してください。"
                 Try
                     StrI = InputBox(Str1, "一括コピー", , -1, -1)
-                    If StrI = "" Then Exit Sub
+                    If StrI = "" Then Exit Do
                     Nend = Val(StrI) : Kj(3) = Nend
                 Catch
                     Exit Do

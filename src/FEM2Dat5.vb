@@ -265,17 +265,17 @@ Public Class FEM2Dat5
 
         '前回データの読み込み
         Try
-            Dim StR As StreamReader = New StreamReader(Fx)
-            For I = 1 To 3
-                ' A missing or unreadable file leaves the fields at zero, and the empty Catch
-                ' ignores the error.
-                Xvert(I) = CSng(StR.ReadLine)
-                YVert(I) = CSng(StR.ReadLine)
-            Next I
-            Mesh(1) = CInt(StR.ReadLine)
-            Mesh(2) = CInt(StR.ReadLine)
-            Fsum = CSng(StR.ReadLine)
-            StR.Close()
+            Using StR As StreamReader = New StreamReader(Fx)
+                For I = 1 To 3
+                    ' A missing or unreadable file leaves the fields at zero, and the empty Catch
+                    ' ignores the error.
+                    Xvert(I) = CSng(StR.ReadLine)
+                    YVert(I) = CSng(StR.ReadLine)
+                Next I
+                Mesh(1) = CInt(StR.ReadLine)
+                Mesh(2) = CInt(StR.ReadLine)
+                Fsum = CSng(StR.ReadLine)
+            End Using
         Catch
         End Try
 

@@ -258,13 +258,14 @@ Public Class FEM2Dat6
                 Next
                 xsum = 0
                 ysum = 0
-                ' The weights sum to 1 (4×0.5 − 4×0.25). For a cell with straight edges and
-                ' midside nodes at the edge midpoints, the result is the cell centre.
+                ' The shape values at the cell centre: −0.25 for the corners (odd i) and 0.5 for
+                ' the midsides, summing to 1. This maps the centre through the cell's curved
+                ' edges.
                 For i = 1 To 8
                     If i Mod 2 = 0 Then
-                        rs = -0.25
-                    Else
                         rs = 0.5
+                    Else
+                        rs = -0.25
                     End If
                     xsum = xsum + rs * xebuf(i)
                     ysum = ysum + rs * yebuf(i)
@@ -471,14 +472,14 @@ Public Class FEM2Dat6
         Fx = FEM2Com.DirOpen & "\FEM2Dat6.tmp"
         Try
             Dim i As Integer
-            Dim stfile As New System.IO.StreamReader(Fx)
-            For i = 1 To 3
-                Xset(i) = stfile.ReadLine()
-                Yset(i) = stfile.ReadLine()
-            Next
-            MeshStd = stfile.ReadLine()
-            Fsum = stfile.ReadLine()
-            stfile.Close()
+            Using stfile As New System.IO.StreamReader(Fx)
+                For i = 1 To 3
+                    Xset(i) = stfile.ReadLine()
+                    Yset(i) = stfile.ReadLine()
+                Next
+                MeshStd = stfile.ReadLine()
+                Fsum = stfile.ReadLine()
+            End Using
         Catch
         End Try
         ' 0 means no value came from the file, so the default of 5 is used.

@@ -16,10 +16,13 @@ Public Class FEM2Menu
 
     ''' <summary>
     ''' Opens recent-file slot i (1 to 6, matching UseFileB1 to UseFileB6) by putting its path in Fm
-    ''' and showing AnalDat6 in read mode, the same mode the load menu uses.
+    ''' and showing AnalDat6 in read mode, behind the same unsaved-data gate as the load menu.
     ''' </summary>
     Private Sub UFileBOpen(ByVal i As Integer)
         '使用順のファイルを開く  ############################
+        Dim DataStored As Integer
+        DataStoreCheck(DataStored)
+        If DataStored = 7 Then Exit Sub
         Fm = UFileB(i)
         InOut = 0
         Dim AnalDat6 As AnalDat6 = New AnalDat6

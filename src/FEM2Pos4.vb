@@ -309,6 +309,7 @@ Public Class FEM2Pos4
 
         strb = "δZ" + Str(dnode)
         DrawNodeVar(gr, strb, xcenter, ycenter)                                 '  Draw.vb
+        colorα.Dispose()
     End Sub
 
     Private Sub ParamDisp()
@@ -392,6 +393,7 @@ Public Class FEM2Pos4
                 Next i
             End If
         Next k
+        blackPen.Dispose()
     End Sub
 
     Private Sub SurfaceDraw2(ByRef gr As Graphics, ByVal k1 As Integer, ByVal k2 As Integer)
@@ -678,14 +680,20 @@ Public Class FEM2Pos4
                         Ymb = e.Y
                         Xmouse(1) = Xmb
                         Ymouse(1) = Ymb
+                        ' A click with no move is a frame of no size, not one left by an earlier drag.
+                        Xmouse(2) = Xmb
+                        Ymouse(2) = Ymb
                         KmouseDrag = 1                          '   ドラッグコマンド開始
                     End If
                 End If
 
             Case Windows.Forms.MouseButtons.Middle
                 If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
+                    ' The last preview point starts here too, so a release with no move pans by 0.
                     Xm0 = e.X
                     Ym0 = e.Y
+                    Xm1 = e.X
+                    Ym1 = e.Y
                 End If
 
             Case Windows.Forms.MouseButtons.Right       '########## Program_Addition ##########
@@ -712,7 +720,7 @@ Public Class FEM2Pos4
     End Sub
 
     Private Sub PictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
-        Dim xb, i As Integer
+        Dim i As Integer
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
             If KeyShift > 0 Then    '   Shift＋LeftMouse
@@ -736,22 +744,12 @@ Public Class FEM2Pos4
                     Ymb = e.Y
                     Xmouse(2) = Xmb
                     Ymouse(2) = Ymb
-                    ' Keeps Xmouse(1) ≤ Xmouse(2) and Ymouse(1) ≤ Ymouse(2), which is the order
-                    ' XYfocus and the zoom conversion expect.
-                    If Xmouse(1) > Xmouse(2) Then
-                        xb = Xmouse(1)
-                        Xmouse(1) = Xmouse(2)
-                        Xmouse(2) = xb
-                    End If
-                    If Ymouse(1) > Ymouse(2) Then
-                        xb = Ymouse(1)
-                        Ymouse(1) = Ymouse(2)
-                        Ymouse(2) = xb
-                    End If
-                    XYfocus.X = Xmouse(1)
-                    XYfocus.Y = Ymouse(1)
-                    XYfocus.Width = Xmouse(2) - Xmouse(1)
-                    XYfocus.Height = Ymouse(2) - Ymouse(1)
+                    ' Xmouse(1) and Ymouse(1) stay at the press point, so the frame runs from the
+                    ' smaller to the larger of each pair whichever way the mouse goes.
+                    XYfocus.X = Math.Min(Xmouse(1), Xmouse(2))
+                    XYfocus.Y = Math.Min(Ymouse(1), Ymouse(2))
+                    XYfocus.Width = Math.Abs(Xmouse(2) - Xmouse(1))
+                    XYfocus.Height = Math.Abs(Ymouse(2) - Ymouse(1))
                     DrawFocusRect2()
                     KmouseDrag = 2
                 End If
@@ -880,8 +878,9 @@ Public Class FEM2Pos4
                 ic = 0
                 KindRot = 0
                 DrawFocusRect(gr)
-                xs1 = Xmouse(1) : ys1 = Ymouse(1)
-                xs2 = Xmouse(2) : ys2 = Ymouse(2)
+                ' The zoom conversion and ElemSearch take the smaller corner first.
+                xs1 = Math.Min(Xmouse(1), Xmouse(2)) : ys1 = Math.Min(Ymouse(1), Ymouse(2))
+                xs2 = Math.Max(Xmouse(1), Xmouse(2)) : ys2 = Math.Max(Ymouse(1), Ymouse(2))
                 If e.Button = Windows.Forms.MouseButtons.Left Then
                     l1 = MsgBox("選択領域を拡大しますか？", MsgBoxStyle.YesNo, "画像の拡大")
 
@@ -994,6 +993,9 @@ Public Class FEM2Pos4
         grs.DrawString(strb, font2, myname, 20.0F, 60.0F)
         ' The picture is printed at 600 by 450 whatever the window size.
         grs.DrawImage(PictureBox1.Image, 20, 80, 600, 450)
+        font1.Dispose()
+        font2.Dispose()
+        myname.Dispose()
     End Sub
 
     Private Sub FEM2Pos4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

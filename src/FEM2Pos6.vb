@@ -5,7 +5,7 @@ Public Class FEM2Pos6
     ''' <summary>
     ''' KmouseDrag is 0 with no drag, 1 once the left button is down, and 2 while a reversible frame
     ''' is on screen and must be erased before the next one is drawn. KspecR becomes -1 after a
-    ''' rubber-band zoom.
+    ''' rubber-band zoom, and 0 again when the whole model is drawn.
     ''' </summary>
     Dim KmouseDrag, KspecR, Kstruct As Integer
     Dim LineWidth As Integer
@@ -358,6 +358,7 @@ Public Class FEM2Pos6
         ba = ba & ka & Str(dmm(1)) & Chr(13) & Chr(10)
         ba = ba & ki & Str(dmm(2))
         Call DrawNodeVar(gr, ba, xtmp, ytmp)
+        pen.Dispose()
     End Sub
     Private Sub ReDrawExe()
         Dim ht, wd As Integer
@@ -406,6 +407,8 @@ Public Class FEM2Pos6
             KdrawElem(lcnt) = 1
         Next lcnt
         InitFlag = 0
+        ' The whole model is shown as at first, with its centre line and fit, not as a zoom.
+        KspecR = 0
         Call InitDrawExe()
     End Sub
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -443,13 +446,19 @@ Public Class FEM2Pos6
                     Ymb = e.Y
                     Xmouse(1) = Xmb
                     Ymouse(1) = Ymb
+                    ' A click with no move is a frame of no size, not one left by an earlier drag.
+                    Xmouse(2) = Xmb
+                    Ymouse(2) = Ymb
                     KmouseDrag = 1
                 End If
             Case System.Windows.Forms.MouseButtons.Middle
                 If (e.X > 0 And e.Y > 0) _
                    And (e.X < PictureBox1.Width And e.Y < PictureBox1.Height) Then
+                    ' The last preview point starts here too, so a release with no move pans by 0.
                     Xm0 = e.X
                     Ym0 = e.Y
+                    Xm1 = e.X
+                    Ym1 = e.Y
                 End If
             Case System.Windows.Forms.MouseButtons.Right
                 Dim xtmp, ytmp As Single
@@ -466,7 +475,7 @@ Public Class FEM2Pos6
     End Sub
     Private Sub PictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
         Handles PictureBox1.MouseMove
-        Dim tm, Lp As Integer
+        Dim Lp As Integer
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             If ((e.X <> Xmb) Or (e.Y <> Ymb)) And (e.X > 0 And e.Y > 0) _
                And (e.X < PictureBox1.Width And e.Y < PictureBox1.Height) Then
@@ -479,20 +488,12 @@ Public Class FEM2Pos6
                 Ymb = e.Y
                 Xmouse(2) = Xmb
                 Ymouse(2) = Ymb
-                If Xmouse(1) > Xmouse(2) Then
-                    tm = Xmouse(1)
-                    Xmouse(1) = Xmouse(2)
-                    Xmouse(2) = tm
-                End If
-                If Ymouse(1) > Ymouse(2) Then
-                    tm = Ymouse(1)
-                    Ymouse(1) = Ymouse(2)
-                    Ymouse(2) = tm
-                End If
-                XYfocus.X = Xmouse(1)
-                XYfocus.Y = Ymouse(1)
-                XYfocus.Width = Xmouse(2) - Xmouse(1)
-                XYfocus.Height = Ymouse(2) - Ymouse(1)
+                ' Xmouse(1) and Ymouse(1) stay at the press point, so the frame runs from the
+                ' smaller to the larger of each pair whichever way the mouse goes.
+                XYfocus.X = Math.Min(Xmouse(1), Xmouse(2))
+                XYfocus.Y = Math.Min(Ymouse(1), Ymouse(2))
+                XYfocus.Width = Math.Abs(Xmouse(2) - Xmouse(1))
+                XYfocus.Height = Math.Abs(Ymouse(2) - Ymouse(1))
                 Call DrawFocusRect2()
                 KmouseDrag = 2
             End If
@@ -531,10 +532,11 @@ Public Class FEM2Pos6
             'マウスドラッグ終了
             kflag = 0
             Call DrawFocusRect(gr1)
-            x1 = Xmouse(1)
-            y1 = Ymouse(1)
-            x3 = Xmouse(2)
-            y3 = Ymouse(2)
+            ' The zoom conversion and ElemSearch2 take the smaller corner first.
+            x1 = Math.Min(Xmouse(1), Xmouse(2))
+            y1 = Math.Min(Ymouse(1), Ymouse(2))
+            x3 = Math.Max(Xmouse(1), Xmouse(2))
+            y3 = Math.Max(Ymouse(1), Ymouse(2))
 
             If MsgBox("選択領域を拡大しますか？", MsgBoxStyle.YesNo, "画像の拡大") = MsgBoxResult.Yes Then
                 ' Selection corners are turned back into bitmap coordinates before searching the
@@ -629,6 +631,9 @@ Public Class FEM2Pos6
         ' Always printed at 600x450, whatever the on-screen box size.
         g.DrawImage(PictureBox1.Image, 20, 100, 600, 450)
 
+        f1.Dispose()
+        f2.Dispose()
+        b.Dispose()
     End Sub
     Private Sub FEM2Pos6_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         ' &H1B is Escape. KeyPreview lets the form see it whichever control has focus.

@@ -19,10 +19,11 @@ Public Class FEM2Post
         Title = sr.ReadLine
         CalcRes = Title
         ' The first line is skipped, and the second line is the title that starts the displayed
-        ' text.
+        ' text. Without the marker the loop stops at end of file, and the reads after it join as
+        ' empty text.
         Do
             s = sr.ReadLine
-        Loop Until s = "＜最大値データ＞"
+        Loop Until s Is Nothing OrElse s = "＜最大値データ＞"
         CalcRes = CalcRes & Cr & s
         ' Nrow lines after the marker are taken as they stand. An Ntype outside 1 to 4 leaves Nrow
         ' at 0, so only the marker line is shown.
@@ -56,7 +57,7 @@ Public Class FEM2Post
         Do
             s = sr.ReadLine
             sw.WriteLine(s)
-        Loop Until s = "＊＊ 変位等の出力 ＊＊"
+        Loop Until s Is Nothing OrElse s = "＊＊ 変位等の出力 ＊＊"
         s = sr.ReadLine
         sw.WriteLine(s)
         If Ntype = 3 Then
@@ -236,7 +237,7 @@ Public Class FEM2Post
         sr = New System.IO.StreamReader(Fy)
         Do
             s = sr.ReadLine
-        Loop Until s = "＊＊ 拘束節点の反力 ＊＊"
+        Loop Until s Is Nothing OrElse s = "＊＊ 拘束節点の反力 ＊＊"
         s = sr.ReadLine
         rb(1) = 0.0
         rb(2) = 0.0
@@ -262,7 +263,7 @@ Public Class FEM2Post
         End If
         Do
             s = sr.ReadLine
-        Loop Until s = "＜最大値データ＞"
+        Loop Until s Is Nothing OrElse s = "＜最大値データ＞"
         s = sr.ReadLine
         s = sr.ReadLine
         rb(3) = 0.0
@@ -364,36 +365,44 @@ Public Class FEM2Post
             Exit Sub
         End If
         Call TmpFileOut()
-        ' Only the plot kinds (1, 2) need Tdisp and Tu. Kinds 3 and 4 read Fy directly.
-        If KindPost < 3 Then
-            ReDim Tdisp(Npoint, 2)
-            ReDim Tu(Npoint)
-            If Ntype <> 3 Then
-                Call Elem2DPrep()
-                Call CfileDispU(Fy, Tdisp)
-            Else
-                Call Elem3DPrep()
-                Call CfileDispSU(Fy, Tdisp)
-            End If
-        End If
-
-        Select Case KindPost
-            Case 1      '等高線図の作成（KindPost = 1）
-                Dim F As New FEM2Pos1
-                F.Show()
-            Case 2
+        ' A result file that ends before one of its markers stops the reads below with an
+        ' exception, reported like an unreadable input file.
+        Try
+            ' Only the plot kinds (1, 2) need Tdisp and Tu. Kinds 3 and 4 read Fy directly.
+            If KindPost < 3 Then
+                ReDim Tdisp(Npoint, 2)
+                ReDim Tu(Npoint)
                 If Ntype <> 3 Then
-                    Dim F As New FEM2Pos6
-                    F.Show()
+                    Call Elem2DPrep()
+                    Call CfileDispU(Fy, Tdisp)
                 Else
-                    Dim F As New FEM2Pos4
-                    F.Show()
+                    Call Elem3DPrep()
+                    Call CfileDispSU(Fy, Tdisp)
                 End If
-            Case 3
-                Call ResDataTreat()
-            Case 4
-                Call ResDataKeyDisp()
-        End Select
+            End If
+
+            Select Case KindPost
+                Case 1      '等高線図の作成（KindPost = 1）
+                    Dim F As New FEM2Pos1
+                    F.Show()
+                Case 2
+                    If Ntype <> 3 Then
+                        Dim F As New FEM2Pos6
+                        F.Show()
+                    Else
+                        Dim F As New FEM2Pos4
+                        F.Show()
+                    End If
+                Case 3
+                    Call ResDataTreat()
+                Case 4
+                    Call ResDataKeyDisp()
+            End Select
+        Catch ex As Exception
+            KfileOK = 0
+            MsgBox("結果データファイルを読み込めません！", , "ファイルエラー")
+            Exit Sub
+        End Try
         ' The plot forms are shown modelessly, so they stay open after this dialog closes.
         Close()
     End Sub

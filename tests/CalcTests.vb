@@ -115,6 +115,10 @@ Public Class CalcTests
                    Assert.Contains("座標位置荷重の座標が構造外にあります！", Boxes.Last())
                    Assert.False(Application.OpenForms.OfType(Of FEM2Cal3)().Any(Function(f) f.Visible))
                    Assert.True(m.Visible)
+                   ' Just above the top edge of element 1 is near enough to be taken as on it.
+                   XFA(1) = 2.6 : YFA(1) = 2.01
+                   Analyse(m, "edge.dat")
+                   Assert.Contains("計算が終了しました。", Boxes.Last())
                End Sub)
     End Sub
 

@@ -19,9 +19,35 @@ Public Class DrawTests
         Return New System.Drawing.PointF(x, y)
     End Function
 
-    Private Shared Sub Mouse(ByVal d As FEM2DDraw, ByVal name As String, ByVal b As MouseButtons, ByVal p As System.Drawing.PointF)
-        Invoke(d, "PictureBox1_Mouse" & name, d.PictureBox1, New MouseEventArgs(b, 1, CInt(p.X), CInt(p.Y), 0))
+    Private Shared Sub Mouse(ByVal d As Form, ByVal name As String, ByVal b As MouseButtons, ByVal p As System.Drawing.PointF)
+        Invoke(d, "PictureBox1_Mouse" & name, Nothing, New MouseEventArgs(b, 1, CInt(p.X), CInt(p.Y), 0))
     End Sub
+
+    ''' <summary>
+    ''' A left drag from the bottom-right corner of the picture box to its top-left, back by two
+    ''' pixels at the end: the frame stays on the press point, so it holds the whole picture.
+    ''' </summary>
+    Friend Shared Sub BackDrag(ByVal d As Form, ByVal box As PictureBox)
+        Mouse(d, "Down", MouseButtons.Left, New System.Drawing.PointF(box.Width - 3, box.Height - 3))
+        Mouse(d, "Move", MouseButtons.Left, New System.Drawing.PointF(3, 3))
+        Mouse(d, "Move", MouseButtons.Left, New System.Drawing.PointF(5, 5))
+        Mouse(d, "Up", MouseButtons.Left, New System.Drawing.PointF(5, 5))
+    End Sub
+
+    ''' <summary>
+    ''' A middle drag by (50, 30), then a middle click elsewhere: the pan offset after each.
+    ''' </summary>
+    Friend Shared Function Pans(ByVal d As Form) As Single()
+        Dim f As System.Reflection.FieldInfo = d.GetType().GetField("Xmove", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+        Dim x0 As Single = CSng(f.GetValue(d))
+        Mouse(d, "Down", MouseButtons.Middle, New System.Drawing.PointF(100, 100))
+        Mouse(d, "Move", MouseButtons.Middle, New System.Drawing.PointF(150, 130))
+        Mouse(d, "Up", MouseButtons.Middle, New System.Drawing.PointF(150, 130))
+        Dim x1 As Single = CSng(f.GetValue(d))
+        Mouse(d, "Down", MouseButtons.Middle, New System.Drawing.PointF(300, 200))
+        Mouse(d, "Up", MouseButtons.Middle, New System.Drawing.PointF(300, 200))
+        Return {x1 - x0, CSng(f.GetValue(d)) - x0}
+    End Function
 
     ''' <summary>
     ''' A left drag over the model rectangle x1..x2, y1..y2, with Ctrl held when ctrl is set.
@@ -65,6 +91,11 @@ Public Class DrawTests
                    Drag(d, 20, 20, 30, 30, False)
                    Assert.Contains("拡大する要素がありません！", Boxes.Last())
                    Assert.Equal({1, 2}, {KE1, KE2})
+                   ' Dragged up and left, then back a little: the frame still holds the model.
+                   BackDrag(d, d.PictureBox1)
+                   Assert.Contains("選択領域を拡大しますか？", Boxes.Last())
+                   ' A middle click after a pan leaves the view where the pan put it.
+                   Assert.Equal({50.0F, 50.0F}, Pans(d))
                End Sub)
     End Sub
 

@@ -161,6 +161,8 @@ Public Class EditTests
                    f.TextBox5.Text = "1.5"
                    f.Button1.PerformClick()
                    Assert.Equal(4, NforceA)
+                   ' The first quarter's point is its centre mapped through the circle's edge.
+                   Assert.Equal(1.32766, XFA(1), 4)
                    Assert.Equal(1.0F, Enumerable.Range(1, 4).Sum(Function(i) ForceA(i, 1)), 4)
                    Assert.Contains("円形分布荷重の換算処理終了", Boxes.Last())
                    Assert.Equal(1, KdataChange)

@@ -80,6 +80,30 @@ Public Class InputTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' 一括コピー stores the grid first, deleting a marked row; Cancel then still shows the rest.
+    ''' </summary>
+    <Fact>
+    Public Sub BulkCopyCancelledAfterADeletion()
+        Ui.Run(Sub()
+                   Dim m As FEM2Menu = Menu()
+                   ReadModel(m, "cant.dat")
+                   Counts(m)
+                   Dim g As FEM2Dat2 = Opened(Of FEM2Dat2)()
+                   g.Button1.PerformClick()
+                   g.Button1.PerformClick()
+                   CType(g.DataGrid1.DataSource, DataTable).Rows(0)(1) = "-1"
+                   Invoke(g, "DataGrid1_MouseUp", Nothing, Nothing)
+                   Handlers("Form") = Sub(f As Form)
+                                          f.DialogResult = DialogResult.Cancel
+                                          f.Close()
+                                      End Sub
+                   g.Button3.PerformClick()
+                   g.Button1.PerformClick()
+                   Assert.Equal({0, 6, 9}, Nrest)
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub PastedRowsAreKeptAndUndone()
         Ui.Run(Sub()
@@ -99,6 +123,15 @@ Public Class InputTests
                    Assert.Equal({0, 0, 2.5F, 0}, {X(3), Y(3), X(4), Y(4)})
                    n.Button6.PerformClick()
                    Assert.Equal({5.0F, 0, 7.5F, 0}, {X(3), Y(3), X(4), Y(4)})
+                   ' Restraint 1 marked for deletion, then node 13 pasted on restraint 3 (node 9).
+                   n.Button1.PerformClick()
+                   CType(n.DataGrid1.DataSource, DataTable).Rows(0)(1) = "-1"
+                   Clipboard.SetText("13")
+                   n.DataGrid1.CurrentCell = n.DataGrid1(1, 2)
+                   n.Button5.PerformClick()
+                   Assert.Equal({0, 6, 13}, Nrest)
+                   n.Button6.PerformClick()
+                   Assert.Equal({0, 6, 9}, Nrest)
                    n.Close()
                    m.MenuOpt2.PerformClick()
                    m.MenuOpt3.PerformClick()

@@ -133,6 +133,13 @@ Public Class MenuFileTests
                    Popup(m)
                    Assert.Equal("1: " & Data("cant.dat"), m.UseFileB1.Text)
                    Assert.Equal("2: " & Data("plate.dat"), m.UseFileB2.Text)
+                   ' Unsaved changes: the warning first, and No keeps them.
+                   X(5) = 99 : KdataChange = 1
+                   Answer = MsgBoxResult.No
+                   m.UseFileB2.PerformClick()
+                   Assert.Contains("保存なしでよいですか？", Boxes.Last())
+                   Assert.Empty(Application.OpenForms.OfType(Of AnalDat6)())
+                   Assert.Equal(99.0F, X(5))
                End Sub)
     End Sub
 End Class

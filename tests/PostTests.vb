@@ -78,12 +78,26 @@ Public Class PostTests
     <Fact>
     Public Sub DisplacementPictures()
         Ui.Run(Sub()
-                   Dim m As FEM2Menu = Analysed("cant.dat")
+                   Dim m As FEM2Menu = Menu()
+                   DfileInputU(Data("cant.dat"))
+                   ' With no load nothing moves, and the picture is drawn at a magnification of 1.
+                   Nforce = 0
+                   CalcTests.Analyse(m, "still.dat")
                    Post(m.MenuDisp)
-                   Assert.Contains("変位図", Opened(Of FEM2Pos6)().Label1.Text)
+                   Assert.Equal(1.0F, DispRatio)
+                   m = Analysed("cant.dat")
+                   Post(m.MenuDisp)
+                   Dim d As FEM2Pos6 = Opened(Of FEM2Pos6)()
+                   Assert.Contains("変位図", d.Label1.Text)
+                   ' A frame dragged up and left stays on its press point; a middle click keeps the pan.
+                   DrawTests.BackDrag(d, d.PictureBox1)
+                   Assert.Contains("選択領域を拡大しますか？", Boxes.Last())
+                   Assert.Equal({50.0F, 50.0F}, DrawTests.Pans(d))
                    m = Analysed("plate.dat")
                    Post(m.MenuDisp)
                    Dim p As FEM2Pos4 = Opened(Of FEM2Pos4)()
+                   DrawTests.BackDrag(p, p.PictureBox1)
+                   Assert.Contains("選択領域を拡大しますか？", Boxes.Last())
                    p.Button9.PerformClick()
                    Dim h As MouseShiftP = Opened(Of MouseShiftP)()
                    Assert.Contains("50ピクセル", h.Label1.Text)
@@ -92,6 +106,26 @@ Public Class PostTests
                    p.TextBox2.Text = "200"
                    p.Button10.PerformClick()
                    Assert.Equal(200.0F, DispRatio)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A model file given as the result file has none of the result's markers.
+    ''' </summary>
+    <Fact>
+    Public Sub AResultFileWithoutItsMarkersIsReported()
+        Ui.Run(Sub()
+                   Dim m As FEM2Menu = Menu()
+                   For Each job As Tuple(Of String, MenuItem) In {Tuple.Create("cant.dat", m.MenuDisp), Tuple.Create("plate.dat", m.MenuDisp), Tuple.Create("cant.dat", m.MenuPostM), Tuple.Create("cant.dat", m.MenuPostKD)}
+                       job.Item2.PerformClick()
+                       Dim f As FEM2Post = Opened(Of FEM2Post)()
+                       f.TextBox1.Text = Data(job.Item1)
+                       f.TextBox2.Text = Data(job.Item1)
+                       f.Button1.PerformClick()
+                       If job.Item2 IsNot m.MenuPostKD Then Assert.Contains("結果データファイルを読み込めません！", Boxes.Last())
+                   Next
+                   Assert.Contains("解析結果の主要値表示", Boxes.Last())
+                   Assert.Contains("片持ち梁", Boxes.Last())
                End Sub)
     End Sub
 
