@@ -51,10 +51,10 @@ Public Class FEM2Cal3
         Dim i, id, ie, j, je, js, jsp, k, ni, ns As Integer
         Dim wtf As Single
         Dim e, h, rnu As Double
-        Dim el1(FEM2Com.Ndim) As Single
+        Dim el1(Ndim) As Single
         Dim WKx(), WK2() As Single
-        ReDim WKx(FEM2Com.Nvar), WK2(FEM2Com.Nvar)
-        Select Case FEM2Com.Ntype
+        ReDim WKx(Nvar), WK2(Nvar)
+        Select Case Ntype
             Case Is = 3
                 sbuf = "＜節点番号、Ｗ、Ｍθx、Ｍθy＞"
             Case Is = 4
@@ -68,15 +68,15 @@ Public Class FEM2Cal3
         ' jsp is the material cache for ElemMatrix2, and e, h and rnu carry the cached constants
         ' between elements.
         jsp = 0
-        For i = 1 To FEM2Com.Nbound
-            For k = 1 To FEM2Com.Ndim
+        For i = 1 To Nbound
+            For k = 1 To Ndim
                 el1(k) = 0.0F
             Next k
-            j = FEM2Com.Nrest(i)
-            For ie = 1 To FEM2Com.Nelem
+            j = Nrest(i)
+            For ie = 1 To Nelem
                 je = 0
                 For k = 1 To 8
-                    If FEM2Com.NNelem(ie, k) = j Then
+                    If NNelem(ie, k) = j Then
                         je = k
                         Exit For
                     End If
@@ -84,9 +84,9 @@ Public Class FEM2Cal3
                 If je > 0 Then
                     js = 0
                     For k = 1 To 8
-                        ns = FEM2Com.NNelem(ie, k)
-                        ni = FEM2Com.Ndim * (FEM2Com.Kcomp(ns) - 1)
-                        For id = 1 To FEM2Com.Ndim
+                        ns = NNelem(ie, k)
+                        ni = Ndim * (Kcomp(ns) - 1)
+                        For id = 1 To Ndim
                             js = js + 1
                             WKx(js) = Tf(ni + id)
                         Next id
@@ -94,20 +94,20 @@ Public Class FEM2Cal3
                     'Selection of element type
                     Call ElemMatrix2(ie, jsp, e, h, rnu, WKx)
                     ' Ek holds only the upper triangle, so it is mirrored before the full product.
-                    For id = 2 To FEM2Com.Nvar
+                    For id = 2 To Nvar
                         For k = 1 To id - 1
                             Ek(id, k) = Ek(k, id)
                         Next k
                     Next id
-                    For id = 1 To FEM2Com.Nvar
+                    For id = 1 To Nvar
                         wtf = 0.0F
-                        For k = 1 To FEM2Com.Nvar
+                        For k = 1 To Nvar
                             wtf = wtf + Ek(id, k) * WKx(k)
                         Next k
                         WK2(id) = wtf
                     Next id
-                    k = FEM2Com.Ndim * (je - 1)
-                    For id = 1 To FEM2Com.Ndim
+                    k = Ndim * (je - 1)
+                    For id = 1 To Ndim
                         k = k + 1
                         el1(id) = el1(id) + WK2(k)
                     Next id
@@ -115,35 +115,35 @@ Public Class FEM2Cal3
             Next ie
             'Output of reaction
             sbuf = Str(j)
-            For id = 1 To FEM2Com.Ndim
+            For id = 1 To Ndim
                 ' Free directions are printed as 0.
-                If FEM2Com.Jdirect(i, id) = 0 Then
+                If Jdirect(i, id) = 0 Then
                     'Non fixed direction
                     el1(id) = 0
                 End If
-                js = FEM2Com.Jdirect(i, id)
+                js = Jdirect(i, id)
                 sbuf = sbuf & ",  " & Str(el1(id))
             Next id
             SwK.WriteLine(sbuf)
         Next i
         ' For inclined supports, the summed x-y force is rotated into the slope frame, and only
         ' the component of the fixed rotated DOF is printed.
-        If FEM2Com.Ntype <> 3 And FEM2Com.Nslope > 0 Then
+        If Ntype <> 3 And Nslope > 0 Then
             Dim xa, ya, za, zrad As Single
             zrad = 0.017453294F
             SwK.WriteLine("-----------------------------------------------")
             SwK.WriteLine("＊＊ 傾斜拘束節点の反力 ＊＊")
             sbuf = "＜節点番号、傾斜に垂直の力＞"
             SwK.WriteLine(sbuf)
-            For i = 1 To FEM2Com.Nslope
-                For k = 1 To FEM2Com.Ndim
+            For i = 1 To Nslope
+                For k = 1 To Ndim
                     el1(k) = 0.0F
                 Next k
-                j = FEM2Com.Nsrest(i)
-                For ie = 1 To FEM2Com.Nelem
+                j = Nsrest(i)
+                For ie = 1 To Nelem
                     je = 0
                     For k = 1 To 8
-                        If FEM2Com.NNelem(ie, k) = j Then
+                        If NNelem(ie, k) = j Then
                             je = k
                             Exit For
                         End If
@@ -151,35 +151,35 @@ Public Class FEM2Cal3
                     If je > 0 Then
                         js = 0
                         For k = 1 To 8
-                            ns = FEM2Com.NNelem(ie, k)
-                            ni = FEM2Com.Ndim * (FEM2Com.Kcomp(ns) - 1)
-                            For id = 1 To FEM2Com.Ndim
+                            ns = NNelem(ie, k)
+                            ni = Ndim * (Kcomp(ns) - 1)
+                            For id = 1 To Ndim
                                 js = js + 1
                                 WKx(js) = Tf(ni + id)
                             Next id
                         Next k
                         'Selection of element type
                         Call ElemMatrix2(ie, jsp, e, h, rnu, WKx)
-                        For id = 2 To FEM2Com.Nvar
+                        For id = 2 To Nvar
                             For k = 1 To id - 1
                                 Ek(id, k) = Ek(k, id)
                             Next k
                         Next id
-                        For id = 1 To FEM2Com.Nvar
+                        For id = 1 To Nvar
                             wtf = 0.0F
-                            For k = 1 To FEM2Com.Nvar
+                            For k = 1 To Nvar
                                 wtf = wtf + Ek(id, k) * WKx(k)
                             Next k
                             WK2(id) = wtf
                         Next id
-                        k = FEM2Com.Ndim * (je - 1)
-                        For id = 1 To FEM2Com.Ndim
+                        k = Ndim * (je - 1)
+                        For id = 1 To Ndim
                             k = k + 1
                             el1(id) = el1(id) + WK2(k)
                         Next id
                     End If
                 Next ie
-                za = FEM2Com.SAngle(i) * zrad
+                za = SAngle(i) * zrad
                 xa = Math.Cos(za)
                 ya = Math.Sin(za)
                 WKx(1) = xa * el1(1) + ya * el1(2)
@@ -198,8 +198,8 @@ Public Class FEM2Cal3
     Private Sub BMatrix(ByVal kg As Integer)
         'Calculation of strain matrix
         Dim i, id, ie, j As Integer
-        For i = 1 To FEM2Com.Nstress
-            For j = 1 To FEM2Com.Nvar
+        For i = 1 To Nstress
+            For j = 1 To Nvar
                 B(i, j) = 0.0
             Next j
         Next i
@@ -208,35 +208,35 @@ Public Class FEM2Cal3
             'Element type selection
             i = ie + 1
             ' Plane types: rows εx, εy and γxy on columns u and v.
-            Select Case FEM2Com.Ntype
+            Select Case Ntype
                 Case Is <= 2
                     ie = i + 1
-                    B(1, i) = FEM2Com.Dx(id)
-                    B(2, ie) = FEM2Com.Dy(id)
-                    B(3, i) = FEM2Com.Dy(id)
-                    B(3, ie) = FEM2Com.Dx(id)
+                    B(1, i) = Dx(id)
+                    B(2, ie) = Dy(id)
+                    B(3, i) = Dy(id)
+                    B(3, ie) = Dx(id)
                 ' Plate: three columns per node. Rows 1 to 3 are curvatures from the two rotation
                 ' columns. Rows 4 and 5 are shear strains: the derivative of the deflection minus
                 ' the rotation.
                 Case Is = 3
-                    B(4, i) = FEM2Com.Dy(id)
-                    B(5, i) = FEM2Com.Dx(id)
+                    B(4, i) = Dy(id)
+                    B(5, i) = Dx(id)
                     i = i + 1
                     ie = i + 1
-                    B(1, i) = -FEM2Com.Dy(id)
-                    B(2, ie) = -FEM2Com.Dx(id)
-                    B(3, i) = -FEM2Com.Dx(id)
-                    B(3, ie) = -FEM2Com.Dy(id)
-                    B(4, i) = -FEM2Com.Shape(id)
-                    B(5, ie) = -FEM2Com.Shape(id)
+                    B(1, i) = -Dy(id)
+                    B(2, ie) = -Dx(id)
+                    B(3, i) = -Dx(id)
+                    B(3, ie) = -Dy(id)
+                    B(4, i) = -Shape(id)
+                    B(5, ie) = -Shape(id)
                 Case Is = 4
                     ie = i + 1
-                    B(1, i) = FEM2Com.Dx(id)
-                    B(2, ie) = FEM2Com.Dy(id)
+                    B(1, i) = Dx(id)
+                    B(2, ie) = Dy(id)
                     ' Hoop strain u/r, so XG(kg) must not be zero.
-                    B(3, i) = FEM2Com.Shape(id) / XG(kg)
-                    B(4, i) = FEM2Com.Dy(id)
-                    B(4, ie) = FEM2Com.Dx(id)
+                    B(3, i) = Shape(id) / XG(kg)
+                    B(4, i) = Dy(id)
+                    B(4, ie) = Dx(id)
             End Select
         Next id
     End Sub
@@ -252,10 +252,10 @@ Public Class FEM2Cal3
         scpx = 0.0F
         scpy = 0.0F
         For i = 1 To 8
-            ckx = FEM2Com.XE(i)
-            cky = FEM2Com.YE(i)
-            scpx = scpx + FEM2Com.Shape(i) * FEM2Com.XE(i)
-            scpy = scpy + FEM2Com.Shape(i) * FEM2Com.YE(i)
+            ckx = XE(i)
+            cky = YE(i)
+            scpx = scpx + Shape(i) * XE(i)
+            scpy = scpy + Shape(i) * YE(i)
         Next i
         ckx = scpx - xc
         cky = scpy - yc
@@ -277,50 +277,50 @@ Public Class FEM2Cal3
         Dim wzo As Single
         Dim gravx(2) As Double
         'Gravity applied
-        If FEM2Com.KindGrav > 0 Then
+        If KindGrav > 0 Then
             ' Gravity DOFs by type: plate loads only DOF 1 (deflection), axisymmetric only DOF 2
             ' (axial), and plane types both.
-            Select Case FEM2Com.Ntype
+            Select Case Ntype
                 Case Is = 3
                     klor = 1
                     kup = 1
-                    gravx(1) = FEM2Com.GravMulti(1)
+                    gravx(1) = GravMulti(1)
                 Case Is = 4
                     klor = 2
                     kup = 2
-                    gravx(2) = FEM2Com.GravMulti(1)
+                    gravx(2) = GravMulti(1)
                 Case Else
                     klor = 1
                     kup = 2
-                    gravx(1) = FEM2Com.GravMulti(1)
-                    gravx(2) = FEM2Com.GravMulti(2)
+                    gravx(1) = GravMulti(1)
+                    gravx(2) = GravMulti(2)
             End Select
         End If
         'Revolution force
-        If FEM2Com.Ntype = 4 And FEM2Com.KindRevF > 0 Then
+        If Ntype = 4 And KindRevF > 0 Then
             ' ud / AccGrav is the mass density and kgr the angular speed 2π·RevPS. RevPS = 10
             ' gives ω² ≈ 3948.
-            shforce = ud / FEM2Com.AccGrav
-            kgr = 6.283185F * FEM2Com.RevPS
+            shforce = ud / AccGrav
+            kgr = 6.283185F * RevPS
             time1 = kgr * kgr
         End If
         m = 0
-        For i = 1 To FEM2Com.Ngaus
-            sux = FEM2Com.PosGaus(i)
-            For j = 1 To FEM2Com.Ngaus
-                suy = FEM2Com.PosGaus(j)
+        For i = 1 To Ngaus
+            sux = PosGaus(i)
+            For j = 1 To Ngaus
+                suy = PosGaus(j)
                 m = m + 1
                 'Shape function calculation at the gauss point
                 Call ShapeFunc(sux, suy)
                 'Jacobian calculation at the gauss point
                 Call JacobElem(ie, m, rjac)
                 ' GausInit needs Shape for this same point, so it must follow ShapeFunc.
-                If istage > 0 And FEM2Com.KindDPL > 0 Then Call GausInit(m)
+                If istage > 0 And KindDPL > 0 Then Call GausInit(m)
                 ' Integration weight |J|·wi·wj, multiplied by thickness h for plane types and by
                 ' 2πr for axisymmetric. The plate D already contains h.
-                wf = rjac * FEM2Com.WeightG(i) * FEM2Com.WeightG(j)
+                wf = rjac * WeightG(i) * WeightG(j)
                 'Justify the coordinate 
-                Select Case FEM2Com.Ntype
+                Select Case Ntype
                     Case Is < 3
                         wf = wf * h
                     Case Is = 4
@@ -329,27 +329,27 @@ Public Class FEM2Cal3
                 End Select
                 If istage = 0 Then
                     'Gravity force,Revolution force
-                    If FEM2Com.KindGrav > 0 Then
+                    If KindGrav > 0 Then
                         wfx = ud * wf
-                        If FEM2Com.Ntype = 3 Then
+                        If Ntype = 3 Then
                             ' Plate gravity needs the thickness that the weight above leaves out.
                             wfx = wfx * h
                         End If
                         For id = 1 To 8
-                            je = FEM2Com.NNelem(ie, id)
-                            js = FEM2Com.Ndim * (FEM2Com.Kcomp(je) - 1)
-                            shape1 = wfx * FEM2Com.Shape(id)
+                            je = NNelem(ie, id)
+                            js = Ndim * (Kcomp(je) - 1)
+                            shape1 = wfx * Shape(id)
                             For k = klor To kup
                                 n = js + k
                                 Tf(n) = Tf(n) + shape1 * gravx(k)
                             Next k
                         Next id
                     End If
-                    If FEM2Com.Ntype = 4 And FEM2Com.KindRevF > 0 Then
+                    If Ntype = 4 And KindRevF > 0 Then
                         For id = 1 To 8
-                            je = FEM2Com.NNelem(ie, id)
-                            js = FEM2Com.Ndim * (FEM2Com.Kcomp(je) - 1) + 1
-                            shape1 = shforce * FEM2Com.Shape(id) * wf
+                            je = NNelem(ie, id)
+                            js = Ndim * (Kcomp(je) - 1) + 1
+                            shape1 = shforce * Shape(id) * wf
                             ' Centrifugal load ρ·ω²·r·N·w on the radial DOF.
                             Tf(js) = Tf(js) + shape1 * time1 * XG(m)
                         Next id
@@ -357,10 +357,10 @@ Public Class FEM2Cal3
                 End If
                 'B and D matrix,Db calculation
                 Call BMatrix(m)
-                For ks = 1 To FEM2Com.Nstress
-                    For kv = 1 To FEM2Com.Nvar
+                For ks = 1 To Nstress
+                    For kv = 1 To Nvar
                         Db(ks, kv) = 0.0
-                        For k = 1 To FEM2Com.Nstress
+                        For k = 1 To Nstress
                             Db(ks, kv) = Db(ks, kv) + D(ks, k) * B(k, kv)
                         Next k
                     Next kv
@@ -369,7 +369,7 @@ Public Class FEM2Cal3
                         Sgaus(m, ks) = 0.0
                         n = 0
                         For id = 1 To 8
-                            For kd = 1 To FEM2Com.Ndim
+                            For kd = 1 To Ndim
                                 n = n + 1
                                 Sgaus(m, ks) = Sgaus(m, ks) + Db(ks, n) * Eu(n)
                             Next kd
@@ -378,19 +378,19 @@ Public Class FEM2Cal3
                 Next ks
                 If istage = 0 Then
                     'Ek=Ek+(Bt*De*B) w*J
-                    For kv = 1 To FEM2Com.Nvar
+                    For kv = 1 To Nvar
                         ' k starts at kv, so only the upper triangle is accumulated.
-                        For k = kv To FEM2Com.Nvar
-                            For ks = 1 To FEM2Com.Nstress
+                        For k = kv To Nvar
+                            For ks = 1 To Nstress
                                 Ek(kv, k) = Ek(kv, k) + B(ks, kv) * Db(ks, k) * wf
                             Next ks
                         Next k
                     Next kv
                 Else
-                    Select Case FEM2Com.Ntype
+                    Select Case Ntype
                         Case Is = 2
                             ' Plane strain keeps σz = ν(σx + σy) in the extra column Nstress + 1.
-                            Sgaus(m, FEM2Com.Nstress + 1) = rnu * (Sgaus(m, 1) + Sgaus(m, 2))
+                            Sgaus(m, Nstress + 1) = rnu * (Sgaus(m, 1) + Sgaus(m, 2))
                         Case Is = 3
                             'Convert the MX to ML
                             wzo = -h * h / 6.0F
@@ -422,33 +422,33 @@ Public Class FEM2Cal3
         Dim i, id, j, ks, kv As Integer
         Dim sxi, sxj As Double
         kg = 0
-        For i = 1 To FEM2Com.Ngaus
-            sxi = FEM2Com.PosGaus(i)
-            For j = 1 To FEM2Com.Ngaus
-                sxj = FEM2Com.PosGaus(j)
+        For i = 1 To Ngaus
+            sxi = PosGaus(i)
+            For j = 1 To Ngaus
+                sxj = PosGaus(j)
                 kg = kg + 1
                 Call ShapeFunc(sxi, sxj)
                 'Jacobian calculating
                 Call JacobElem(ie, kg, rjac)
-                weig = rjac * FEM2Com.WeightG(i) * FEM2Com.WeightG(j)
-                Select Case FEM2Com.Ntype
+                weig = rjac * WeightG(i) * WeightG(j)
+                Select Case Ntype
                     Case Is < 3
                         weig = weig * h
                     Case Is = 4
                         weig = weig * 6.283185F * XG(kg)
                 End Select
                 Call BMatrix(kg)
-                For ks = 1 To FEM2Com.Nstress
-                    For kv = 1 To FEM2Com.Nvar
+                For ks = 1 To Nstress
+                    For kv = 1 To Nvar
                         Db(ks, kv) = 0.0
-                        For id = 1 To FEM2Com.Nstress
+                        For id = 1 To Nstress
                             Db(ks, kv) = Db(ks, kv) + D(ks, id) * B(id, kv)
                         Next id
                     Next kv
                 Next ks
-                For kv = 1 To FEM2Com.Nvar
-                    For id = kv To FEM2Com.Nvar
-                        For ks = 1 To FEM2Com.Nstress
+                For kv = 1 To Nvar
+                    For id = kv To Nvar
+                        For ks = 1 To Nstress
                             Ek(kv, id) = Ek(kv, id) + B(ks, kv) * Db(ks, id) * weig
                         Next ks
                     Next id
@@ -484,12 +484,12 @@ Public Class FEM2Cal3
         Dim unum As Integer
         Dim i As Integer
         unum = FreeFile()
-        fname = FEM2Com.DirOpen & "\FEM2debug2.dat"
+        fname = DirOpen & "\FEM2debug2.dat"
         FileOpen(unum, fname, OpenMode.Output)
         sbuf = "右辺ベクトル"
         WriteLine(unum, sbuf)
         WriteLine(unum, "行番号、右辺値")
-        For i = 1 To FEM2Com.Nall
+        For i = 1 To Nall
             sbuf = Str(i)
             sbuf = sbuf & ",  " & Str(Tf(i))
             PrintLine(unum, sbuf)
@@ -508,25 +508,25 @@ Public Class FEM2Cal3
         Dim k, kkk, kmat, ns As Integer
         Dim cks, pks As Double
         Dim i, id, j As Integer
-        kmat = FEM2Com.NumMat(ie)
+        kmat = NumMat(ie)
         If kmat <> kb Then
-            For id = 1 To FEM2Com.Nstress
-                For j = 1 To FEM2Com.Nstress
+            For id = 1 To Nstress
+                For j = 1 To Nstress
                     D(id, j) = 0.0
                 Next j
             Next id
             kb = kmat
             'Elastic constant and Shear deformation coefficient
-            e = FEM2Com.DataMat(kmat, 1)
-            rnu = FEM2Com.DataMat(kmat, 2)
+            e = DataMat(kmat, 1)
+            rnu = DataMat(kmat, 2)
             'Element kind selection
-            If FEM2Com.Ntype < 4 Then
-                h = FEM2Com.DataMat(kmat, 3)
-                ud = FEM2Com.DataMat(kmat, 4)
+            If Ntype < 4 Then
+                h = DataMat(kmat, 3)
+                ud = DataMat(kmat, 4)
             Else
-                ud = FEM2Com.DataMat(kmat, 3)
+                ud = DataMat(kmat, 3)
             End If
-            Select Case FEM2Com.Ntype
+            Select Case Ntype
                 Case Is = 1 'Plane stress
                     ' Plane stress example with E = 200000 and ν = 0.3: cks = 219780, D(1,2) =
                     ' 65934 and D(3,3) = 76923.
@@ -571,38 +571,38 @@ Public Class FEM2Cal3
             End Select
         End If
         ' Only the upper triangle of Ek is cleared, matching what is filled later.
-        For id = 1 To FEM2Com.Nvar
-            For j = id To FEM2Com.Nvar
+        For id = 1 To Nvar
+            For j = id To Nvar
                 Ek(id, j) = 0.0
             Next j
         Next id
         'Element matrix generation
         k = 0
         For id = 1 To 8
-            kkk = FEM2Com.NNelem(ie, id)
-            FEM2Com.XE(id) = FEM2Com.X(kkk)
-            FEM2Com.YE(id) = FEM2Com.Y(kkk)
+            kkk = NNelem(ie, id)
+            XE(id) = X(kkk)
+            YE(id) = Y(kkk)
             ' Undeformed coordinates kept for GausInit.
-            If istage > 0 And FEM2Com.KindDPL > 0 Then
-                XEI(id) = FEM2Com.X(kkk)
-                YEI(id) = FEM2Com.Y(kkk)
+            If istage > 0 And KindDPL > 0 Then
+                XEI(id) = X(kkk)
+                YEI(id) = Y(kkk)
             End If
-            ns = FEM2Com.Ndim * (FEM2Com.Kcomp(kkk) - 1)
-            For i = 1 To FEM2Com.Ndim
+            ns = Ndim * (Kcomp(kkk) - 1)
+            For i = 1 To Ndim
                 k = k + 1
                 ns = ns + 1
                 ' NPrefer maps local DOF k (node by node, Ndim per node) to its global equation. B
                 ' columns, Eu and Store use the same order.
-                FEM2Com.NPrefer(k) = ns
+                NPrefer(k) = ns
                 ' With KindDPL > 0, the geometry is the input coordinates plus the previous pass's
                 ' displacements in Tfx. Only the first two DOFs move a node.
-                If FEM2Com.KindDPL > 0 Then
+                If KindDPL > 0 Then
                     'Reflesh for damage body
                     Select Case i
                         Case Is = 1
-                            FEM2Com.XE(id) = FEM2Com.XE(id) + Tfx(ns)
+                            XE(id) = XE(id) + Tfx(ns)
                         Case Is = 2
-                            FEM2Com.YE(id) = FEM2Com.YE(id) + Tfx(ns)
+                            YE(id) = YE(id) + Tfx(ns)
                     End Select
                 End If
             Next i
@@ -620,22 +620,22 @@ Public Class FEM2Cal3
         Dim k, kkk, kmat As Integer
         Dim cks, pks As Double
         Dim i, id, j As Integer
-        kmat = FEM2Com.NumMat(ie)
+        kmat = NumMat(ie)
         If kmat <> kb Then
-            For id = 1 To FEM2Com.Nstress
-                For j = 1 To FEM2Com.Nstress
+            For id = 1 To Nstress
+                For j = 1 To Nstress
                     D(id, j) = 0.0
                 Next j
             Next id
             kb = kmat
             'Elastic constant and Shear deformation coefficient
-            e = FEM2Com.DataMat(kmat, 1)
-            rnu = FEM2Com.DataMat(kmat, 2)
+            e = DataMat(kmat, 1)
+            rnu = DataMat(kmat, 2)
             'Element kind selection
-            If FEM2Com.Ntype < 4 Then
-                h = FEM2Com.DataMat(kmat, 3)
+            If Ntype < 4 Then
+                h = DataMat(kmat, 3)
             End If
-            Select Case FEM2Com.Ntype
+            Select Case Ntype
                 Case Is = 1 'Plane stress
                     cks = e / (1.0 - rnu * rnu)
                     D(1, 1) = cks
@@ -674,26 +674,26 @@ Public Class FEM2Cal3
                 Case Else
             End Select
         End If
-        For id = 1 To FEM2Com.Nvar
-            For j = id To FEM2Com.Nvar
+        For id = 1 To Nvar
+            For j = id To Nvar
                 Ek(id, j) = 0.0
             Next j
         Next id
         'Element matrix generation
         k = 0
         For id = 1 To 8
-            kkk = FEM2Com.NNelem(ie, id)
-            FEM2Com.XE(id) = FEM2Com.X(kkk)
-            FEM2Com.YE(id) = FEM2Com.Y(kkk)
-            For i = 1 To FEM2Com.Ndim
+            kkk = NNelem(ie, id)
+            XE(id) = X(kkk)
+            YE(id) = Y(kkk)
+            For i = 1 To Ndim
                 k = k + 1
-                If FEM2Com.KindDPL > 0 Then
+                If KindDPL > 0 Then
                     'Reflesh for damage body
                     Select Case i
                         Case Is = 1
-                            FEM2Com.XE(id) = FEM2Com.XE(id) + zbuf(k)
+                            XE(id) = XE(id) + zbuf(k)
                         Case Is = 2
-                            FEM2Com.YE(id) = FEM2Com.YE(id) + zbuf(k)
+                            YE(id) = YE(id) + zbuf(k)
                     End Select
                 End If
             Next i
@@ -713,10 +713,10 @@ Public Class FEM2Cal3
         ' Step factors read by KHSolver; they must be set before it runs.
         CInc = 3.0F
         CRed = 0.2F
-        For i = 1 To FEM2Com.NforceA
-            wxa = FEM2Com.XFA(i)
-            wya = FEM2Com.YFA(i)
-            FEM2Com.ElemFA(ie, wxa, wya)
+        For i = 1 To NforceA
+            wxa = XFA(i)
+            wya = YFA(i)
+            ElemFA(ie, wxa, wya)
             ' ie = 0 after the element lookup is treated as a point outside the model.
             If ie = 0 Then
                 MsgBox("座標位置荷重の座標が構造外にあります！", , "データエラー")
@@ -725,8 +725,8 @@ Public Class FEM2Cal3
             End If
             'Setting of the proper element
             For id = 1 To 8
-                FEM2Com.XE(id) = FEM2Com.X(FEM2Com.NNelem(ie, id))
-                FEM2Com.YE(id) = FEM2Com.Y(FEM2Com.NNelem(ie, id))
+                XE(id) = X(NNelem(ie, id))
+                YE(id) = Y(NNelem(ie, id))
             Next id
             wx = 0.2F
             wy = 0.2F
@@ -735,11 +735,11 @@ Public Class FEM2Cal3
             Call ShapeFuncS(wx, wy)
             For id = 1 To 8
                 'Setting of point load information
-                je = FEM2Com.NNelem(ie, id)
-                jt = FEM2Com.Ndim * (FEM2Com.Kcomp(je) - 1)
-                For j = 1 To FEM2Com.Ndim
+                je = NNelem(ie, id)
+                jt = Ndim * (Kcomp(je) - 1)
+                For j = 1 To Ndim
                     it = jt + j
-                    Tf(it) = Tf(it) + FEM2Com.Shape(id) * FEM2Com.ForceA(i, j)
+                    Tf(it) = Tf(it) + Shape(id) * ForceA(i, j)
                 Next j
             Next id
         Next i
@@ -752,12 +752,12 @@ Public Class FEM2Cal3
     Private Sub FLoadSet()
         'Load vector of node point load
         Dim i, id, js, jw, ns As Integer
-        For i = 1 To FEM2Com.Nforce
-            ns = FEM2Com.KPforce(i)
-            js = FEM2Com.Ndim * (FEM2Com.Kcomp(ns) - 1)
-            For id = 1 To FEM2Com.Ndim
+        For i = 1 To Nforce
+            ns = KPforce(i)
+            js = Ndim * (Kcomp(ns) - 1)
+            For id = 1 To Ndim
                 jw = js + id
-                Tf(jw) = FEM2Com.Force(i, id)
+                Tf(jw) = Force(i, id)
             Next id
         Next i
     End Sub
@@ -771,8 +771,8 @@ Public Class FEM2Cal3
         XGI(kg) = 0.0F
         YGI(kg) = 0.0F
         For i = 1 To 8
-            XGI(kg) = XGI(kg) + XEI(i) * FEM2Com.Shape(i)
-            YGI(kg) = YGI(kg) + YEI(i) * FEM2Com.Shape(i)
+            XGI(kg) = XGI(kg) + XEI(i) * Shape(i)
+            YGI(kg) = YGI(kg) + YEI(i) * Shape(i)
         Next i
     End Sub
 
@@ -785,59 +785,59 @@ Public Class FEM2Cal3
         Dim i, ie, j, je, jz, jtype, jbuf, jt, k, smat As Integer
         Dim sux, suy, dj, shforce As Double
         Dim sp As Double
-        For i = 1 To FEM2Com.Nsurf
-            ie = FEM2Com.KPsurf(i, 1)
-            je = FEM2Com.KPsurf(i, 2)
-            jtype = FEM2Com.KPsurf(i, 3)
+        For i = 1 To Nsurf
+            ie = KPsurf(i, 1)
+            je = KPsurf(i, 2)
+            jtype = KPsurf(i, 3)
             For j = 1 To 3
-                jbuf = FEM2Com.KPsurf(i, j)
-                FEM2Com.XE(j) = FEM2Com.X(jbuf)
-                FEM2Com.YE(j) = FEM2Com.Y(jbuf)
-                If FEM2Com.KindDPL > 0 Then
-                    jt = FEM2Com.Ndim * (FEM2Com.Kcomp(jbuf) - 1)
-                    FEM2Com.XE(j) = FEM2Com.XE(j) + Tfx(jt + 1)
-                    FEM2Com.YE(j) = FEM2Com.YE(j) + Tfx(jt + 2)
+                jbuf = KPsurf(i, j)
+                XE(j) = X(jbuf)
+                YE(j) = Y(jbuf)
+                If KindDPL > 0 Then
+                    jt = Ndim * (Kcomp(jbuf) - 1)
+                    XE(j) = XE(j) + Tfx(jt + 1)
+                    YE(j) = YE(j) + Tfx(jt + 2)
                 End If
             Next j
             ' Plane thickness comes from the material of the first element that contains all three
             ' nodes; with one material, material 1 is used.
-            If FEM2Com.Ntype < 3 Then
-                If FEM2Com.Nmat = 1 Then
+            If Ntype < 3 Then
+                If Nmat = 1 Then
                     smat = 1
                 Else
                     'Identification of the same material
-                    For j = 1 To FEM2Com.Nelem
+                    For j = 1 To Nelem
                         jz = 0
                         For k = 1 To 8
-                            jbuf = FEM2Com.NNelem(j, k)
+                            jbuf = NNelem(j, k)
                             If jbuf = ie Or jbuf = je Or jbuf = jtype Then jz = jz + 1
                         Next k
                         If jz = 3 Then
-                            smat = FEM2Com.NumMat(j)
+                            smat = NumMat(j)
                             Exit For
                         End If
                     Next j
                 End If
-                sp = FEM2Com.DataMat(smat, 3)
+                sp = DataMat(smat, 3)
             End If
-            For j = 1 To FEM2Com.Ngaus
+            For j = 1 To Ngaus
                 Call SideJacob(j, sux, suy, dj)
                 ie = 1
                 Do
-                    je = FEM2Com.KPsurf(i, ie)
-                    jbuf = 2 * FEM2Com.Kcomp(je)
+                    je = KPsurf(i, ie)
+                    jbuf = 2 * Kcomp(je)
                     je = jbuf - 1
                     ' Pn acts along (−dy/dξ, dx/dξ), the left normal of the edge walked from its
                     ' first node to its third, and Pt acts along the edge. The tangent is not
                     ' normalized: its length times the weight is the length element.
-                    shforce = FEM2Com.Shape(ie) * dj
-                    If FEM2Com.Ntype < 3 Then
+                    shforce = Shape(ie) * dj
+                    If Ntype < 3 Then
                         shforce = shforce * sp
                     End If
                     '+Pn
-                    Tf(je) = Tf(je) + (FEM2Com.Ptang(i) * sux - FEM2Com.Pnorm(i) * suy) * shforce
+                    Tf(je) = Tf(je) + (Ptang(i) * sux - Pnorm(i) * suy) * shforce
                     '+Pt
-                    Tf(jbuf) = Tf(jbuf) + (FEM2Com.Pnorm(i) * sux + FEM2Com.Ptang(i) * suy) * shforce
+                    Tf(jbuf) = Tf(jbuf) + (Pnorm(i) * sux + Ptang(i) * suy) * shforce
                     ie = ie + 1
                 Loop Until ie > 3
             Next j
@@ -853,28 +853,28 @@ Public Class FEM2Cal3
         'Bending element and hydraulic load
         Dim i, id, ie, ig, ic, it, jn, jz As Integer
         Dim sux, wj, ws, wf As Double
-        For i = 1 To FEM2Com.Nsurf
-            ie = FEM2Com.KPsurf(i, 1)
+        For i = 1 To Nsurf
+            ie = KPsurf(i, 1)
             'Read the coordinate of elements
             For id = 1 To 8
-                jn = FEM2Com.NNelem(ie, id)
-                FEM2Com.XE(id) = FEM2Com.X(jn)
-                FEM2Com.YE(id) = FEM2Com.Y(jn)
+                jn = NNelem(ie, id)
+                XE(id) = X(jn)
+                YE(id) = Y(jn)
             Next id
             ic = 0
-            For id = 1 To FEM2Com.Ngaus
-                ws = FEM2Com.PosGaus(id)
-                For ig = 1 To FEM2Com.Ngaus
-                    wj = FEM2Com.PosGaus(ig)
+            For id = 1 To Ngaus
+                ws = PosGaus(id)
+                For ig = 1 To Ngaus
+                    wj = PosGaus(ig)
                     'Shape function calculation at the gauss point
                     ic = ic + 1
                     Call ShapeFunc(ws, wj)
                     Call JacobElem(ie, ic, sux)
-                    wf = sux * FEM2Com.WeightG(id) * FEM2Com.WeightG(ig) * FEM2Com.Pnorm(i)
+                    wf = sux * WeightG(id) * WeightG(ig) * Pnorm(i)
                     For jz = 1 To 8
-                        jn = FEM2Com.NNelem(ie, jz)
-                        it = FEM2Com.Ndim * (FEM2Com.Kcomp(jn) - 1) + 1
-                        Tf(it) = Tf(it) + wf * FEM2Com.Shape(jz)
+                        jn = NNelem(ie, jz)
+                        it = Ndim * (Kcomp(jn) - 1) + 1
+                        Tf(it) = Tf(it) + wf * Shape(jz)
                     Next jz
                 Next ig
             Next id
@@ -889,44 +889,44 @@ Public Class FEM2Cal3
     Private Sub InitialSet1()
         'Initial setting of numbers
         Dim irest As Integer
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is = 3
-                FEM2Com.Nstress = 5
-                FEM2Com.Nvar = 24
+                Nstress = 5
+                Nvar = 24
             Case Is = 4
-                FEM2Com.Nstress = 4
-                FEM2Com.Nvar = 16
+                Nstress = 4
+                Nvar = 16
             Case Else
-                FEM2Com.Nstress = 3
-                FEM2Com.Nvar = 16
+                Nstress = 3
+                Nvar = 16
         End Select
-        If FEM2Com.Ntype = 2 Then
-            irest = FEM2Com.Nstress + 1
+        If Ntype = 2 Then
+            irest = Nstress + 1
         Else
-            irest = FEM2Com.Nstress
+            irest = Nstress
         End If
         'Number of all variables
-        FEM2Com.Nall = FEM2Com.Ndim * FEM2Com.Npoint
-        ReDim FEM2Com.NPrefer(FEM2Com.Nvar)
+        Nall = Ndim * Npoint
+        ReDim NPrefer(Nvar)
         'Size of working array
-        ReDim Ek(FEM2Com.Nvar, FEM2Com.Nvar)
-        ReDim B(FEM2Com.Nstress, FEM2Com.Nvar), D(FEM2Com.Nstress, FEM2Com.Nstress)
-        ReDim Db(FEM2Com.Nstress, FEM2Com.Nvar), Nw(FEM2Com.Npoint), Eu(FEM2Com.Nvar)
+        ReDim Ek(Nvar, Nvar)
+        ReDim B(Nstress, Nvar), D(Nstress, Nstress)
+        ReDim Db(Nstress, Nvar), Nw(Npoint), Eu(Nvar)
         ' Sgaus has 9 rows for the 3 × 3 Gauss points. Plane strain keeps one extra column for σz.
-        ReDim Sgaus(9, irest), Spoint(8, irest), Tp(FEM2Com.Npoint, irest)
-        ReDim Tf(FEM2Com.Nall)
-        If FEM2Com.KindDPL > 0 Then
-            ReDim Tfx(FEM2Com.Nall)
+        ReDim Sgaus(9, irest), Spoint(8, irest), Tp(Npoint, irest)
+        ReDim Tf(Nall)
+        If KindDPL > 0 Then
+            ReDim Tfx(Nall)
             ReDim XEI(8), YEI(8)
             ReDim XGI(9), YGI(9)
         End If
         'Data of Gauss point
-        FEM2Com.PosGaus(3) = 0.7745967F
-        FEM2Com.PosGaus(1) = -FEM2Com.PosGaus(3)
-        FEM2Com.PosGaus(2) = 0.0F
-        FEM2Com.WeightG(1) = 5.0F / 9.0F
-        FEM2Com.WeightG(3) = FEM2Com.WeightG(1)
-        FEM2Com.WeightG(2) = 8.0F / 9.0F
+        PosGaus(3) = 0.7745967F
+        PosGaus(1) = -PosGaus(3)
+        PosGaus(2) = 0.0F
+        WeightG(1) = 5.0F / 9.0F
+        WeightG(3) = WeightG(1)
+        WeightG(2) = 8.0F / 9.0F
     End Sub
 
     ''' <summary>
@@ -938,50 +938,50 @@ Public Class FEM2Cal3
         'Setting of variable numbers
         Dim ibuf() As Integer
         Dim i, ndiag, ie, imax, inx, id, j, jdf, jj, knx, l, m, ndg, nx, ny As Integer
-        ReDim ibuf(FEM2Com.Npoint)
+        ReDim ibuf(Npoint)
         ndiag = 0
         ' For one node, the Ndim columns have heights (jj−1)·Ndim+1 up to (jj−1)·Ndim+Ndim, so
         ' their sum is jj·Ndim² − ndg. Example with Ndim = 2 and jj = 3: heights 5 and 6, and 3·4
         ' − 1 = 11.
-        ndg = (FEM2Com.Ndim * (FEM2Com.Ndim - 1)) / 2
-        For i = 1 To FEM2Com.Npoint
+        ndg = (Ndim * (Ndim - 1)) / 2
+        For i = 1 To Npoint
             ' Only nodes within mb of node i are cleared and searched.
             imax = i - mb + 1
             If imax < 0 Then imax = 1
             For l = imax To i
                 ibuf(l) = 0
             Next l
-            inx = FEM2Com.KRcomp(i)
+            inx = KRcomp(i)
             ' Marks every lower-or-equal renumbered node that shares an element with node i, whose
             ' input number is inx.
-            For ie = 1 To FEM2Com.Nelem
+            For ie = 1 To Nelem
                 nx = 0
                 For l = 1 To 8
-                    If FEM2Com.NNelem(ie, l) = inx Then
+                    If NNelem(ie, l) = inx Then
                         nx = 1
                         Exit For
                     End If
                 Next l
                 If nx > 0 Then
                     For l = 1 To 8
-                        jdf = FEM2Com.Kcomp(FEM2Com.NNelem(ie, l))
+                        jdf = Kcomp(NNelem(ie, l))
                         If jdf <= i Then ibuf(jdf) = 1
                     Next l
                 End If
             Next ie
             ' Spring pairs couple their two nodes too, so SpringSet can write the cross terms
             ' inside the profile.
-            If FEM2Com.Nspring > 0 Then
-                For l = 1 To FEM2Com.Nspring
-                    nx = FEM2Com.KPspring(l, 1)
-                    ny = FEM2Com.KPspring(l, 2)
+            If Nspring > 0 Then
+                For l = 1 To Nspring
+                    nx = KPspring(l, 1)
+                    ny = KPspring(l, 2)
                     If nx = inx Then
                         If ny > 0 Then
-                            jdf = FEM2Com.Kcomp(ny)
+                            jdf = Kcomp(ny)
                             If jdf <= i Then ibuf(jdf) = 1
                         End If
                     ElseIf ny = inx Then
-                        jdf = FEM2Com.Kcomp(nx)
+                        jdf = Kcomp(nx)
                         If jdf <= i Then ibuf(jdf) = 1
                     End If
                 Next l
@@ -1000,46 +1000,46 @@ Public Class FEM2Cal3
                 End
             End If
             jj = i - j + 1
-            ndiag = ndiag + jj * FEM2Com.Ndim * FEM2Com.Ndim - ndg
+            ndiag = ndiag + jj * Ndim * Ndim - ndg
         Next i
         NumEff = ndiag
-        ReDim Tk(NumEff), Idiag(FEM2Com.Nall)
+        ReDim Tk(NumEff), Idiag(Nall)
         ndiag = 0
         ndg = 0
         'Vector of skyline start
-        For i = 1 To FEM2Com.Npoint
+        For i = 1 To Npoint
             imax = i - mb + 1
             If imax < 0 Then imax = 1
             For l = imax To i
                 ibuf(l) = 0
             Next l
-            inx = FEM2Com.KRcomp(i)
-            For ie = 1 To FEM2Com.Nelem
+            inx = KRcomp(i)
+            For ie = 1 To Nelem
                 nx = 0
                 For l = 1 To 8
-                    If FEM2Com.NNelem(ie, l) = inx Then
+                    If NNelem(ie, l) = inx Then
                         nx = 1
                         Exit For
                     End If
                 Next l
                 If nx > 0 Then
                     For l = 1 To 8
-                        jdf = FEM2Com.Kcomp(FEM2Com.NNelem(ie, l))
+                        jdf = Kcomp(NNelem(ie, l))
                         If jdf <= i Then ibuf(jdf) = 1
                     Next l
                 End If
             Next ie
-            If FEM2Com.Nspring > 0 Then
-                For l = 1 To FEM2Com.Nspring
-                    nx = FEM2Com.KPspring(l, 1)
-                    ny = FEM2Com.KPspring(l, 2)
+            If Nspring > 0 Then
+                For l = 1 To Nspring
+                    nx = KPspring(l, 1)
+                    ny = KPspring(l, 2)
                     If nx = inx Then
                         If ny > 0 Then
-                            jdf = FEM2Com.Kcomp(ny)
+                            jdf = Kcomp(ny)
                             If jdf <= i Then ibuf(jdf) = 1
                         End If
                     ElseIf ny = inx Then
-                        jdf = FEM2Com.Kcomp(nx)
+                        jdf = Kcomp(nx)
                         If jdf <= i Then ibuf(jdf) = 1
                     End If
                 Next l
@@ -1053,13 +1053,13 @@ Public Class FEM2Cal3
             Next l
             ' All Ndim columns of a node start at the same first row j. The id-th column reaches
             ' down only to its own diagonal, hence m = id in the last node block.
-            For id = 1 To FEM2Com.Ndim
+            For id = 1 To Ndim
                 ndg = ndg + 1
                 For l = j To i
                     If l = i Then
                         m = id
                     Else
-                        m = FEM2Com.Ndim
+                        m = Ndim
                     End If
                     For knx = 1 To m
                         ndiag = ndiag + 1
@@ -1085,12 +1085,12 @@ Public Class FEM2Cal3
         d3 = 0.0
         d4 = 0.0
         For i = 1 To 8
-            XG(kg) = XG(kg) + FEM2Com.XE(i) * FEM2Com.Shape(i)
-            YG(kg) = YG(kg) + FEM2Com.YE(i) * FEM2Com.Shape(i)
-            d1 = d1 + FEM2Com.Ds(i) * FEM2Com.XE(i)
-            d2 = d2 + FEM2Com.Ds(i) * FEM2Com.YE(i)
-            d3 = d3 + FEM2Com.Dt(i) * FEM2Com.XE(i)
-            d4 = d4 + FEM2Com.Dt(i) * FEM2Com.YE(i)
+            XG(kg) = XG(kg) + XE(i) * Shape(i)
+            YG(kg) = YG(kg) + YE(i) * Shape(i)
+            d1 = d1 + Ds(i) * XE(i)
+            d2 = d2 + Ds(i) * YE(i)
+            d3 = d3 + Dt(i) * XE(i)
+            d4 = d4 + Dt(i) * YE(i)
         Next i
         ' dj is the Jacobian determinant, the area per unit reference area. A 4 × 2 rectangle
         ' gives d1 = 2, d4 = 1 and dj = 2, so the reference square of area 4 maps to 8.
@@ -1111,8 +1111,8 @@ Public Class FEM2Cal3
         a12 = -d2 / dj
         a21 = -d3 / dj
         For i = 1 To 8
-            FEM2Com.Dx(i) = a11 * FEM2Com.Ds(i) + a12 * FEM2Com.Dt(i)
-            FEM2Com.Dy(i) = a21 * FEM2Com.Ds(i) + a22 * FEM2Com.Dt(i)
+            Dx(i) = a11 * Ds(i) + a12 * Dt(i)
+            Dy(i) = a21 * Ds(i) + a22 * Dt(i)
         Next i
     End Sub
 
@@ -1187,17 +1187,17 @@ Public Class FEM2Cal3
     ''' </summary>
     Private Sub LoadSet()
         'Load vector calculation
-        If FEM2Com.Nforce > 0 Then
+        If Nforce > 0 Then
             'Point load
             Call FLoadSet()
         End If
-        If FEM2Com.NforceA > 0 Then
+        If NforceA > 0 Then
             'Concentrated point load
             Call FALoadSet()
         End If
-        If FEM2Com.Nsurf > 0 Then
+        If Nsurf > 0 Then
             'Hydraulic load
-            If FEM2Com.Ntype = 3 Then
+            If Ntype = 3 Then
                 Call HLoadSetB()
             Else
                 Call HLoadSet()
@@ -1220,7 +1220,7 @@ Public Class FEM2Cal3
             If work(n) = work(n + 1) Then
                 wl1 = work(n)
                 lw = n
-                For iw = n + 1 To FEM2Com.Npoint
+                For iw = n + 1 To Npoint
                     If wl1 <> work(iw) Then Exit For
                     lwk = iw
                 Next iw
@@ -1250,7 +1250,7 @@ Public Class FEM2Cal3
             Else
                 n = n + 1
             End If
-        Loop Until n >= FEM2Com.Npoint
+        Loop Until n >= Npoint
     End Sub
 
     ''' <summary>
@@ -1261,17 +1261,17 @@ Public Class FEM2Cal3
     Private Sub PnumImproveNew(ByRef mb As Integer, ByVal mbx As Integer, ByVal xbuf() As Single, ByVal ybuf() As Single)
         Dim i, k, kd, kdx As Integer
         Dim xmi, wxmx, wymx As Single
-        Dim kcbuf(FEM2Com.Npoint), kstno As Integer
+        Dim kcbuf(Npoint), kstno As Integer
         'Draw permission information
-        For i = 1 To FEM2Com.Nelem
-            FEM2Com.KdrawElem(i) = 1
+        For i = 1 To Nelem
+            KdrawElem(i) = 1
         Next i
         xmi = 1.2F
         k = 0
-        Call FEM2Com.AxisCheck(k, 1, FEM2Com.Nelem, xmi, FEM2Com.XaxisMin, wxmx, FEM2Com.YaxisMin, wymx, FEM2Com.X, FEM2Com.Y)
+        Call AxisCheck(k, 1, Nelem, xmi, XaxisMin, wxmx, YaxisMin, wymx, X, Y)
         For i = 1 To 2
             Call ShellSort2(i, kcbuf, xbuf, ybuf)
-            Call FEM2Com.BandWidth2(mb, kcbuf)
+            Call BandWidth2(mb, kcbuf)
             If i = 1 Then
                 kd = 1
                 kdx = mb
@@ -1285,17 +1285,17 @@ Public Class FEM2Cal3
         If kdx < mbx Then
             ' kcbuf still holds the last ordering tried, so the chosen one is rebuilt.
             Call ShellSort2(kd, kcbuf, xbuf, ybuf)
-            Call FEM2Com.BandWidth2(mb, kcbuf)
-            For k = 1 To FEM2Com.Npoint
-                FEM2Com.Kcomp(k) = kcbuf(k)
+            Call BandWidth2(mb, kcbuf)
+            For k = 1 To Npoint
+                Kcomp(k) = kcbuf(k)
             Next k
         Else
             'If the band width is not improved, the old numbers are used
             mb = mbx
         End If
-        For k = 1 To FEM2Com.Npoint
-            kstno = FEM2Com.Kcomp(k)
-            FEM2Com.KRcomp(kstno) = k
+        For k = 1 To Npoint
+            kstno = Kcomp(k)
+            KRcomp(kstno) = k
         Next k
     End Sub
 
@@ -1323,12 +1323,12 @@ Public Class FEM2Cal3
 
     Private Sub ResFile1U()
         'Output of file pointer
-        SwK = New System.IO.StreamWriter(FEM2Com.Fy)
+        SwK = New System.IO.StreamWriter(Fy)
         SwK.WriteLine("＜＜２次元構造解析の計算結果＞＞")
         'Title
-        SwK.WriteLine(FEM2Com.Title)
+        SwK.WriteLine(Title)
         Dim sbuf As String
-        sbuf = "［入力データファイル］," & FEM2Com.Fm
+        sbuf = "［入力データファイル］," & Fm
         SwK.WriteLine(sbuf)
         SwK.WriteLine("-----------------------------------------------")
     End Sub
@@ -1347,7 +1347,7 @@ Public Class FEM2Cal3
         Dim sbuf As String
         Dim id, js, jd As Integer
         Dim dv(3) As Single
-        If FEM2Com.KindDPL > 0 Then
+        If KindDPL > 0 Then
             SwK.WriteLine("大変形計算を適用")
             If iconv = 0 Then
                 sbuf = "非収束計算回数," & Str(nk)
@@ -1362,7 +1362,7 @@ Public Class FEM2Cal3
         'Output of displacement data
         sbuf = "＊＊ 変位等の出力 ＊＊"
         SwK.WriteLine(sbuf)
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is < 3
                 sbuf = "＜節点番号、δX、δY＞"
             Case Is = 3
@@ -1371,9 +1371,9 @@ Public Class FEM2Cal3
                 sbuf = "＜節点番号、δR、δZ＞"
         End Select
         SwK.WriteLine(sbuf)
-        For jd = 1 To FEM2Com.Npoint
-            id = FEM2Com.Ndim * (FEM2Com.Kcomp(jd) - 1)
-            For js = 1 To FEM2Com.Ndim
+        For jd = 1 To Npoint
+            id = Ndim * (Kcomp(jd) - 1)
+            For js = 1 To Ndim
                 dv(js) = Tf(id + js)
                 ' Keeps, for each DOF, the signed value of largest magnitude and its input node
                 ' number.
@@ -1383,7 +1383,7 @@ Public Class FEM2Cal3
                 End If
             Next js
             sbuf = Str(jd) & ",  " & Str(dv(1)) & ",  " & Str(dv(2))
-            If FEM2Com.Ntype = 3 Then
+            If Ntype = 3 Then
                 sbuf = sbuf & ",  " & Str(dv(3))
             End If
             SwK.WriteLine(sbuf)
@@ -1405,10 +1405,10 @@ Public Class FEM2Cal3
         SwK.WriteLine(snote)
         SwK.WriteLine(shead)
 
-        FEM2Com.CalcRes = "＜最大値データ＞" & FEM2Com.Cr & snote
-        FEM2Com.CalcRes = FEM2Com.CalcRes & FEM2Com.Cr & shead
+        CalcRes = "＜最大値データ＞" & Cr & snote
+        CalcRes = CalcRes & Cr & shead
 
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is = 3
                 title(1) = "δZ"
                 title(2) = "θX"
@@ -1428,9 +1428,9 @@ Public Class FEM2Cal3
             sbuf = sbuf & Space(10 - Len(sbuf)) & Str(DispMax(i)) & ",  "
             sbuf = sbuf & Space(30 - Len(sbuf)) & Str(KDispMax(i))
             SwK.WriteLine(sbuf)
-            FEM2Com.CalcRes = FEM2Com.CalcRes & vbCrLf & sbuf
+            CalcRes = CalcRes & vbCrLf & sbuf
         Next i
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is = 1
                 title(1) = "σx"
                 title(2) = "σy"
@@ -1490,7 +1490,7 @@ Public Class FEM2Cal3
             sbuf = sbuf & Space(10 - Len(sbuf)) & Str(StMax(i)) & ",  "
             sbuf = sbuf & Space(30 - Len(sbuf)) & Str(KStMax(i))
             SwK.WriteLine(sbuf)
-            FEM2Com.CalcRes = FEM2Com.CalcRes & vbCrLf & sbuf
+            CalcRes = CalcRes & vbCrLf & sbuf
 
         Next i
     End Sub
@@ -1520,9 +1520,9 @@ Public Class FEM2Cal3
                 End If
             Next i
         End If
-        If k < FEM2Com.Nall Then
+        If k < Nall Then
             in1 = mb
-            If k + mb - 1 > FEM2Com.Nall Then in1 = FEM2Com.Nall - k + 1
+            If k + mb - 1 > Nall Then in1 = Nall - k + 1
             For i = 2 To in1
                 ' Row k beyond the diagonal is stored in later columns: (k, m) is Tk(Idiag(m) − m
                 ' + k), with m = k + i − 1.
@@ -1551,9 +1551,9 @@ Public Class FEM2Cal3
         rlim = 0.000001 * rmax
         Dim ub As Single
         ub = 0.0F
-        For i = 1 To FEM2Com.Npoint
-            If System.Math.Abs(FEM2Com.X(i)) < rlim Then
-                k = FEM2Com.Ndim * (FEM2Com.Kcomp(i) - 1) + 1
+        For i = 1 To Npoint
+            If System.Math.Abs(X(i)) < rlim Then
+                k = Ndim * (Kcomp(i) - 1) + 1
                 Call RestCond(k, mb, ub)
             End If
         Next i
@@ -1566,10 +1566,10 @@ Public Class FEM2Cal3
         rmax = 0.0F
         Dim ie, is1, ks As Integer
         Dim rbuf As Single
-        For ie = 1 To FEM2Com.Nelem
+        For ie = 1 To Nelem
             For is1 = 1 To 8
-                ks = FEM2Com.NNelem(ie, is1)
-                rbuf = System.Math.Abs(FEM2Com.X(ks))
+                ks = NNelem(ie, is1)
+                rbuf = System.Math.Abs(X(ks))
                 If rbuf > rmax Then rmax = rbuf
             Next is1
         Next ie
@@ -1592,32 +1592,32 @@ Public Class FEM2Cal3
         at4 = s * at2
         st4 = st2 * 2.0
         'shape function
-        FEM2Com.Shape(1) = (-1.0 + st2 + as2 + at2 - as4 - at4) / 4.0
-        FEM2Com.Shape(2) = (1.0 - t - as2 + as4) / 2.0
-        FEM2Com.Shape(3) = (-1.0 - st2 + as2 + at2 - as4 + at4) / 4.0
-        FEM2Com.Shape(4) = (1.0 + s - at2 - at4) / 2.0
-        FEM2Com.Shape(5) = (-1.0 + st2 + as2 + at2 + as4 + at4) / 4.0
-        FEM2Com.Shape(6) = (1.0 + t - as2 - as4) / 2.0
-        FEM2Com.Shape(7) = (-1.0 - st2 + as2 + at2 + as4 - at4) / 4.0
-        FEM2Com.Shape(8) = (1.0 - s - at2 + at4) / 2.0
+        Shape(1) = (-1.0 + st2 + as2 + at2 - as4 - at4) / 4.0
+        Shape(2) = (1.0 - t - as2 + as4) / 2.0
+        Shape(3) = (-1.0 - st2 + as2 + at2 - as4 + at4) / 4.0
+        Shape(4) = (1.0 + s - at2 - at4) / 2.0
+        Shape(5) = (-1.0 + st2 + as2 + at2 + as4 + at4) / 4.0
+        Shape(6) = (1.0 + t - as2 - as4) / 2.0
+        Shape(7) = (-1.0 - st2 + as2 + at2 + as4 - at4) / 4.0
+        Shape(8) = (1.0 - s - at2 + at4) / 2.0
         'shape function for ksi
-        FEM2Com.Ds(1) = (t + sx - st4 - at2) / 4.0
-        FEM2Com.Ds(2) = -s + st2
-        FEM2Com.Ds(3) = (-t + sx - st4 + at2) / 4.0
-        FEM2Com.Ds(4) = (1.0 - at2) / 2.0
-        FEM2Com.Ds(5) = (t + sx + st4 + at2) / 4.0
-        FEM2Com.Ds(6) = -s - st2
-        FEM2Com.Ds(7) = (-t + sx + st4 - at2) / 4.0
-        FEM2Com.Ds(8) = (-1.0 + at2) / 2.0
+        Ds(1) = (t + sx - st4 - at2) / 4.0
+        Ds(2) = -s + st2
+        Ds(3) = (-t + sx - st4 + at2) / 4.0
+        Ds(4) = (1.0 - at2) / 2.0
+        Ds(5) = (t + sx + st4 + at2) / 4.0
+        Ds(6) = -s - st2
+        Ds(7) = (-t + sx + st4 - at2) / 4.0
+        Ds(8) = (-1.0 + at2) / 2.0
         'shape function for eta
-        FEM2Com.Dt(1) = (s + tx - as2 - st4) / 4.0
-        FEM2Com.Dt(2) = (-1.0 + as2) / 2.0
-        FEM2Com.Dt(3) = (-s + tx - as2 + st4) / 4.0
-        FEM2Com.Dt(4) = -t - st2
-        FEM2Com.Dt(5) = (s + tx + as2 + st4) / 4.0
-        FEM2Com.Dt(6) = (1.0 - as2) / 2.0
-        FEM2Com.Dt(7) = (-s + tx + as2 - st4) / 4.0
-        FEM2Com.Dt(8) = -t + st2
+        Dt(1) = (s + tx - as2 - st4) / 4.0
+        Dt(2) = (-1.0 + as2) / 2.0
+        Dt(3) = (-s + tx - as2 + st4) / 4.0
+        Dt(4) = -t - st2
+        Dt(5) = (s + tx + as2 + st4) / 4.0
+        Dt(6) = (1.0 - as2) / 2.0
+        Dt(7) = (-s + tx + as2 - st4) / 4.0
+        Dt(8) = -t + st2
     End Sub
 
     ''' <summary>
@@ -1631,40 +1631,40 @@ Public Class FEM2Cal3
         'shapefunction
         ss4 = ss2 * t
         st4 = s * st2
-        FEM2Com.Shape(1) = (-1.0F + sx + ss2 + st2 - ss4 - st4) / 4.0F
-        FEM2Com.Shape(2) = (1.0F - t - ss2 + ss4) / 2.0F
-        FEM2Com.Shape(3) = (-1.0F - sx + ss2 + st2 - ss4 + st4) / 4.0F
-        FEM2Com.Shape(4) = (1.0F + s - st2 - st4) / 2.0F
-        FEM2Com.Shape(5) = (-1.0F + sx + ss2 + st2 + ss4 + st4) / 4.0F
-        FEM2Com.Shape(6) = (1.0F + t - ss2 - ss4) / 2.0F
-        FEM2Com.Shape(7) = (-1.0F - sx + ss2 + st2 + ss4 - st4) / 4.0F
-        FEM2Com.Shape(8) = (1.0F - s - st2 + st4) / 2.0F
+        Shape(1) = (-1.0F + sx + ss2 + st2 - ss4 - st4) / 4.0F
+        Shape(2) = (1.0F - t - ss2 + ss4) / 2.0F
+        Shape(3) = (-1.0F - sx + ss2 + st2 - ss4 + st4) / 4.0F
+        Shape(4) = (1.0F + s - st2 - st4) / 2.0F
+        Shape(5) = (-1.0F + sx + ss2 + st2 + ss4 + st4) / 4.0F
+        Shape(6) = (1.0F + t - ss2 - ss4) / 2.0F
+        Shape(7) = (-1.0F - sx + ss2 + st2 + ss4 - st4) / 4.0F
+        Shape(8) = (1.0F - s - st2 + st4) / 2.0F
     End Sub
 
     Private Sub ShellSort2(ByVal kind As Integer, ByRef kcbuf() As Integer, ByVal xbuf() As Single, ByVal ybuf() As Single)
         Dim ip, jw As Integer
         Dim ibuf() As Integer
         Dim work() As Single
-        ReDim ibuf(FEM2Com.Npoint)
-        ReDim work(FEM2Com.Npoint)
+        ReDim ibuf(Npoint)
+        ReDim work(Npoint)
         Select Case kind
             Case Is = 1
                 'Sorting by X
-                For ip = 1 To FEM2Com.Npoint
+                For ip = 1 To Npoint
                     ibuf(ip) = ip
                     work(ip) = xbuf(ip)
                 Next ip
             Case Is = 2
                 'Sorting by Y
-                For ip = 1 To FEM2Com.Npoint
+                For ip = 1 To Npoint
                     ibuf(ip) = ip
                     work(ip) = ybuf(ip)
                 Next ip
         End Select
-        Call ShellSortStd(FEM2Com.Npoint, ibuf, work)
+        Call ShellSortStd(Npoint, ibuf, work)
         Call MiniSort2(kind, ibuf, work, xbuf, ybuf)
         'New number set
-        For jw = 1 To FEM2Com.Npoint
+        For jw = 1 To Npoint
             ' kcbuf(input node) becomes its position in the sorted order, which is its new number.
             kcbuf(ibuf(jw)) = jw
         Next jw
@@ -1710,29 +1710,29 @@ Public Class FEM2Cal3
     Private Sub SideJacob(ByVal ig As Integer, ByRef b1 As Double, ByRef b2 As Double, ByRef b3 As Double)
         Dim dr, rr, rr2 As Double
         Dim i As Integer
-        dr = FEM2Com.PosGaus(ig)
+        dr = PosGaus(ig)
         rr = dr * 2.0
         rr2 = dr * dr
-        FEM2Com.Shape(1) = (-dr + rr2) / 2.0
-        FEM2Com.Shape(2) = 1.0 - rr2
-        FEM2Com.Shape(3) = (dr + rr2) / 2.0
+        Shape(1) = (-dr + rr2) / 2.0
+        Shape(2) = 1.0 - rr2
+        Shape(3) = (dr + rr2) / 2.0
         'Shape function for ksi
-        FEM2Com.Ds(1) = (-1.0 + rr) / 2.0
-        FEM2Com.Ds(2) = -rr
-        FEM2Com.Ds(3) = (1.0 + rr) / 2.0
+        Ds(1) = (-1.0 + rr) / 2.0
+        Ds(2) = -rr
+        Ds(3) = (1.0 + rr) / 2.0
         Dim rls As Double
         rls = 0.0
         b1 = 0.0
         b2 = 0.0
         For i = 1 To 3
-            rls = rls + FEM2Com.XE(i) * FEM2Com.Shape(i)
-            b1 = b1 + FEM2Com.Ds(i) * FEM2Com.XE(i)
-            b2 = b2 + FEM2Com.Ds(i) * FEM2Com.YE(i)
+            rls = rls + XE(i) * Shape(i)
+            b1 = b1 + Ds(i) * XE(i)
+            b2 = b2 + Ds(i) * YE(i)
         Next i
-        If FEM2Com.Ntype < 3 Then
-            b3 = FEM2Com.WeightG(ig)
+        If Ntype < 3 Then
+            b3 = WeightG(ig)
         Else
-            b3 = 6.283185F * rls * FEM2Com.WeightG(ig)
+            b3 = 6.283185F * rls * WeightG(ig)
         End If
     End Sub
 
@@ -1747,11 +1747,11 @@ Public Class FEM2Cal3
         Dim wsx1 As Double
         'Change of fraction
         wsx1 = 0.017453294F
-        For i = 1 To FEM2Com.Nslope
-            kj = FEM2Com.Nsrest(i)
-            kk = FEM2Com.Ndim * (FEM2Com.Kcomp(kj) - 1) + 1
+        For i = 1 To Nslope
+            kj = Nsrest(i)
+            kk = Ndim * (Kcomp(kj) - 1) + 1
             Dim wang, wsina, wcosa, wtfi, wtfi1 As Double
-            wang = FEM2Com.SAngle(i) * wsx1
+            wang = SAngle(i) * wsx1
             wcosa = Math.Cos(wang)
             wsina = Math.Sin(wang)
             wtfi = Tf(kk)
@@ -1775,11 +1775,11 @@ Public Class FEM2Cal3
         Dim wang As Double
         ' Degrees to radians.
         wsx1 = 0.017453294F
-        For i = 1 To FEM2Com.Nslope
-            je = FEM2Com.Nsrest(i)
-            je = FEM2Com.Ndim * (FEM2Com.Kcomp(je) - 1) + 1
+        For i = 1 To Nslope
+            je = Nsrest(i)
+            je = Ndim * (Kcomp(je) - 1) + 1
             '2.2)Rotation of the stiffness matrix
-            wang = FEM2Com.SAngle(i) * wsx1
+            wang = SAngle(i) * wsx1
             wcosa = Math.Cos(wang)
             wsina = Math.Sin(wang)
             'js=<I+1,begin
@@ -1788,7 +1788,7 @@ Public Class FEM2Cal3
             If js < 1 Then js = 1
             'je=<I+1,end
             jtx = je + mh - 1
-            If jtx > FEM2Com.Nall Then jtx = FEM2Com.Nall
+            If jtx > Nall Then jtx = Nall
             '(a)column replace I+1
             For ip = js To je - 1
                 'IP-I+1
@@ -1842,9 +1842,9 @@ Public Class FEM2Cal3
         'Setting reactive force for spreaded condition
         wff = 0.0
         ' Runs only after every rotation is done, so RestCond clears the rotated row and column.
-        For i = 1 To FEM2Com.Nslope
-            je = FEM2Com.Nsrest(i)
-            je = FEM2Com.Ndim * (FEM2Com.Kcomp(je) - 1) + 2
+        For i = 1 To Nslope
+            je = Nsrest(i)
+            je = Ndim * (Kcomp(je) - 1) + 2
             Call RestCond(je, mh, wff)
         Next i
     End Sub
@@ -1870,26 +1870,26 @@ Public Class FEM2Cal3
         Dim br As Brush
         gr = PictureBox2.CreateGraphics()
         fnt = New Font("ＭＳ ゴシック", 9)
-        br = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+        br = New SolidBrush(Color.Black)
         sws = ""
         sbuf = "ｿﾙﾊﾞｰ1 計算中   "
-        Call FEM2Com.TimCal(1, sws)
+        Call TimCal(1, sws)
         sbuf = sbuf + sws
         gr.Clear(Color.White)
         gr.DrawString(sbuf, fnt, br, 1, 1)
-        System.Windows.Forms.Application.DoEvents()
+        Application.DoEvents()
         Dim kd As Integer
         Dim kdm1, kdm2, kdw, rtprg, rtsol As Single
         kcnt = 0
         rtsol = 0.8F
         '１０％事の増分
-        kdm1 = FEM2Com.Nall / 10.0 - 0.001
+        kdm1 = Nall / 10.0 - 0.001
         kdm2 = kdm1
         kd = 0
         tstart = Now
         ' Row 1 needs no reduction, because column 1 holds only its diagonal, which already equals
         ' D(1).
-        For ii = 2 To FEM2Com.Nall
+        For ii = 2 To Nall
             'SolverI-4
             idg = Idiag(ii) - ii
             istart = Idiag(ii - 1) - idg + 1
@@ -1923,7 +1923,7 @@ Public Class FEM2Cal3
                 End If
             Next ij
             'SolverI-8
-            If FEM2Com.KindDPL = 0 Then
+            If KindDPL = 0 Then
                 kdm2 = kdm2 - 1.0F
                 If kdm2 <= 0.0F Then
                     rtsol = rtsol - 0.06
@@ -1939,7 +1939,7 @@ Public Class FEM2Cal3
             If kcnt < 999 Then
                 kcnt = kcnt + 1
             Else
-                System.Windows.Forms.Application.DoEvents()
+                Application.DoEvents()
                 kcnt = 0
             End If
         Next ii
@@ -1963,17 +1963,17 @@ Public Class FEM2Cal3
         Dim br As Brush
         gr = PictureBox2.CreateGraphics()
         fnt = New Font("ＭＳ ゴシック", 9)
-        br = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+        br = New SolidBrush(Color.Black)
         sws = ""
         sbuf = "ｿﾙﾊﾞｰ2 計算中   "
-        Call FEM2Com.TimCal(1, sws)
+        Call TimCal(1, sws)
         sbuf = sbuf + sws
         gr.Clear(Color.White)
         gr.DrawString(sbuf, fnt, br, 1, 1)
-        System.Windows.Forms.Application.DoEvents()
+        Application.DoEvents()
         ' Forward step: y(ic) = f(ic) − Σ U(j,ic)·y(j), summed over the rows j stored in column
         ' ic.
-        For ic = 2 To FEM2Com.Nall
+        For ic = 2 To Nall
             w = 0.0
             idg = Idiag(ic) - ic
             js = Idiag(ic - 1) - idg + 1
@@ -1986,7 +1986,7 @@ Public Class FEM2Cal3
             'II-10
             Tf(ic) = Tf(ic) - w
         Next ic
-        For ic = 1 To FEM2Com.Nall
+        For ic = 1 To Nall
             ir = Idiag(ic)
             ' A zero D means the constrained system is singular, and the program ends here.
             If Tk(ir) = 0.0 Then
@@ -1998,13 +1998,13 @@ Public Class FEM2Cal3
             Tf(ic) = Tf(ic) / Tk(ir)
         Next ic
         'Last treatment
-        ic = FEM2Com.Nall - 1
+        ic = Nall - 1
         While ic >= 1
             js = ic + 1
             ' Back substitution looks at most mh columns ahead, so it assumes no column reaches
             ' more than mh rows above its diagonal.
             je = js + mh - 1
-            If je > FEM2Com.Nall Then je = FEM2Com.Nall
+            If je > Nall Then je = Nall
             w = 0.0
             For j = js To je
                 ' Idiag(j-1) − Idiag(j) + j + 1 is the first stored row of column j. Row ic is
@@ -2035,27 +2035,27 @@ Public Class FEM2Cal3
         Dim i, js, ks, is1, ic, jz, jw, iz, z As Integer
         Dim wff As Single
         Dim dircos(2), fleng(2), pw(2), wk(2), wf(2) As Single
-        For i = 1 To FEM2Com.Nspring
-            If FEM2Com.KPspring(i, 2) = 0 Then
+        For i = 1 To Nspring
+            If KPspring(i, 2) = 0 Then
                 'Support spring
-                js = FEM2Com.Ndim * (FEM2Com.Kcomp(FEM2Com.KPspring(i, 1)) - 1)
-                For ic = 1 To FEM2Com.Ndim
+                js = Ndim * (Kcomp(KPspring(i, 1)) - 1)
+                For ic = 1 To Ndim
                     js = js + 1
                     iz = Idiag(js)
                     ' Each DOF of the node gets −Cspring on the diagonal and +Fspring in the load.
-                    Tk(iz) = Tk(iz) - FEM2Com.Cspring(i, ic)
-                    Tf(js) = Tf(js) + FEM2Com.Fspring(i, ic)
+                    Tk(iz) = Tk(iz) - Cspring(i, ic)
+                    Tf(js) = Tf(js) + Fspring(i, ic)
                 Next ic
             Else
                 '(b)Combination spring
-                If FEM2Com.Ntype <> 3 Then
-                    ks = FEM2Com.KPspring(i, 1)
-                    is1 = FEM2Com.KPspring(i, 2)
+                If Ntype <> 3 Then
+                    ks = KPspring(i, 1)
+                    is1 = KPspring(i, 2)
                     'II-1-1
-                    fleng(1) = FEM2Com.X(ks)
-                    fleng(2) = FEM2Com.Y(ks)
-                    pw(1) = FEM2Com.X(is1)
-                    pw(2) = FEM2Com.Y(is1)
+                    fleng(1) = X(ks)
+                    fleng(2) = Y(ks)
+                    pw(1) = X(is1)
+                    pw(2) = Y(is1)
                     ' dircos is the unit vector from the first node to the second. Nodes at the
                     ' same point give a zero length here.
                     Call CosCalc2(fleng, pw, dircos)
@@ -2063,12 +2063,12 @@ Public Class FEM2Cal3
                     For ic = 1 To 2
                         ' Only Cspring(i, 1) and Fspring(i, 1) are used: one axial stiffness and
                         ' one axial force.
-                        wk(ic) = FEM2Com.Cspring(i, 1) * dircos(ic)
-                        wf(ic) = FEM2Com.Fspring(i, 1) * dircos(ic)
+                        wk(ic) = Cspring(i, 1) * dircos(ic)
+                        wf(ic) = Fspring(i, 1) * dircos(ic)
                     Next ic
                     'II-1-3
-                    ks = FEM2Com.Ndim * (FEM2Com.Kcomp(ks) - 1)
-                    is1 = FEM2Com.Ndim * (FEM2Com.Kcomp(is1) - 1)
+                    ks = Ndim * (Kcomp(ks) - 1)
+                    is1 = Ndim * (Kcomp(is1) - 1)
                     For ic = 1 To 2
                         If ic = 1 Then
                             js = ks
@@ -2124,11 +2124,11 @@ Public Class FEM2Cal3
         'Global matrix+Ek
         'Store and set global matrix to current element
         Dim i, idx, js, jn, jsdg, jz As Integer
-        For i = 1 To FEM2Com.Nvar
-            For idx = i To FEM2Com.Nvar
+        For i = 1 To Nvar
+            For idx = i To Nvar
                 'Global variable number
-                js = FEM2Com.NPrefer(i)
-                jn = FEM2Com.NPrefer(idx)
+                js = NPrefer(i)
+                jn = NPrefer(idx)
                 If js > jn Then
                     jz = js
                     js = jn
@@ -2154,29 +2154,29 @@ Public Class FEM2Cal3
         Dim jw, je, js, id, in1, is1, istage, kb, kda, kg, idg, istart, m, nn As Integer
         Dim vk1, vk2, vk3, vk4, vk5, sig, sx, sy, sxy, txz, tyz As Double
         '# # # # #   Initial set of unknown variables	# # # # # # # # # #
-        If FEM2Com.Ntype = 2 Then
-            m = FEM2Com.Nstress + 1
+        If Ntype = 2 Then
+            m = Nstress + 1
         Else
-            m = FEM2Com.Nstress
+            m = Nstress
         End If
         istage = 1
-        For in1 = 1 To FEM2Com.Npoint
+        For in1 = 1 To Npoint
             Nw(in1) = 0
             For id = 1 To m
                 Tp(in1, id) = 0.0
             Next id
         Next in1
-        System.Windows.Forms.Application.DoEvents()
+        Application.DoEvents()
         '# # # # #   Calculation of all element    # # # # #
         kda = 0
-        For jw = 1 To FEM2Com.Nelem
+        For jw = 1 To Nelem
             'The value of the element nodal variable
             'to the Eu()
             idg = 0
             For js = 1 To 8
-                je = FEM2Com.NNelem(jw, js)
-                istart = FEM2Com.Ndim * (FEM2Com.Kcomp(je) - 1)
-                For id = 1 To FEM2Com.Ndim
+                je = NNelem(jw, js)
+                istart = Ndim * (Kcomp(je) - 1)
+                For id = 1 To Ndim
                     idg = idg + 1
                     istart = istart + 1
                     Eu(idg) = Tf(istart)
@@ -2191,7 +2191,7 @@ Public Class FEM2Cal3
                     Spoint(js, id) = 0.0
                 Next id
                 For kg = 1 To 9
-                    vk5 = FEM2Com.Tr(js, kg)
+                    vk5 = Tr(js, kg)
                     For id = 1 To m
                         Spoint(js, id) = Spoint(js, id) + vk5 * Sgaus(kg, id)
                     Next id
@@ -2200,7 +2200,7 @@ Public Class FEM2Cal3
             'The nodal stress to the Tp()
             in1 = 0
             For js = 1 To 8
-                je = FEM2Com.Kcomp(FEM2Com.NNelem(jw, js))
+                je = Kcomp(NNelem(jw, js))
                 in1 = in1 + 1
                 Nw(je) = Nw(je) + 1
                 For id = 1 To m
@@ -2210,13 +2210,13 @@ Public Class FEM2Cal3
             If kda < 99 Then
                 kda = kda + 1
             Else
-                System.Windows.Forms.Application.DoEvents()
+                Application.DoEvents()
                 kda = 0
             End If
         Next jw
         SwK.WriteLine("-----------------------------------------------")
         SwK.WriteLine("＊＊ 節点応力の出力 ＊＊")
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is = 1
                 sbuf = "＜節点番号、σx、σy、τxy、σmax、σmin、τmax、"
                 sbuf += "σmises、θps＞"
@@ -2231,16 +2231,16 @@ Public Class FEM2Cal3
                 sbuf += "τmax、σmises、θps＞"
         End Select
         SwK.WriteLine(sbuf)
-        System.Windows.Forms.Application.DoEvents()
+        Application.DoEvents()
         kda = 0
-        For je = 1 To FEM2Com.Npoint
-            is1 = FEM2Com.Kcomp(je)
+        For je = 1 To Npoint
+            is1 = Kcomp(je)
             If Nw(is1) > 0 Then
                 'Average the nodal value and calculate max value
                 nn = Nw(is1)
                 sx = Tp(is1, 1) / nn
                 sy = Tp(is1, 2) / nn
-                Select Case FEM2Com.Ntype
+                Select Case Ntype
                     Case Is < 3
                         sxy = Tp(is1, 3) / nn
                     Case Is = 3
@@ -2252,13 +2252,13 @@ Public Class FEM2Cal3
                         sxy = Tp(is1, 4) / nn
                 End Select
                 ' For plane strain, σz is in column 4.
-                If FEM2Com.Ntype = 2 Then sig = Tp(is1, 4) / nn
+                If Ntype = 2 Then sig = Tp(is1, 4) / nn
                 Call StressOut2(je, sig, sx, sy, sxy, txz, tyz)
             End If
             If kda < 999 Then
                 kda = kda + 1
             Else
-                System.Windows.Forms.Application.DoEvents()
+                Application.DoEvents()
                 kda = 0
             End If
         Next je
@@ -2274,14 +2274,14 @@ Public Class FEM2Cal3
         Dim i, ni As Integer
         Dim smax, smin, stmax, ang, da As Single
         Dim dd, dt As Double
-        If FEM2Com.Ntype = 2 Then
-            ni = FEM2Com.Nstress + 1
+        If Ntype = 2 Then
+            ni = Nstress + 1
         Else
-            ni = FEM2Com.Nstress
+            ni = Nstress
         End If
         sdx(1) = sx
         sdx(2) = sy
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is = 1
                 sdx(3) = txy
             Case Is = 2
@@ -2320,7 +2320,7 @@ Public Class FEM2Cal3
         smin = dd - dt
         stmax = dt
         ' The axisymmetric hoop stress may be the largest or smallest principal stress.
-        If FEM2Com.Ntype = 4 Then
+        If Ntype = 4 Then
             'Consideration about direction circumstance stress
             da = sth
             If da > smax Then
@@ -2329,7 +2329,7 @@ Public Class FEM2Cal3
                 smin = da
             End If
         End If
-        If FEM2Com.Ntype = 3 Then
+        If Ntype = 3 Then
             For i = 1 To 2
                 If i = 1 Then
                     da = System.Math.Abs(txz)
@@ -2343,7 +2343,7 @@ Public Class FEM2Cal3
         sdx(ni + 1) = smax
         sdx(ni + 2) = smin
         sdx(ni + 3) = stmax
-        Select Case FEM2Com.Ntype
+        Select Case Ntype
             Case Is = 1
                 ' Plane stress von Mises. With the example above, 10000 + 400 − 2000 + 2700 =
                 ' 11100, so σmises ≈ 105.4.
@@ -2360,7 +2360,7 @@ Public Class FEM2Cal3
         sbuf = Str(ip)
         Dim j, k As Integer
         'Output of stress and sign replace
-        If FEM2Com.Ntype = 3 Then
+        If Ntype = 3 Then
             ' On a plate the opposite face has the opposite sign, so its σmax is −σmin and its
             ' σmin is −σmax. Each is printed after the matching front-face value.
             smax = -sdx(6)
@@ -2462,11 +2462,11 @@ Public Class FEM2Cal3
         Dim br As Brush
         gr = PictureBox2.CreateGraphics()
         fnt = New Font("ＭＳ ゴシック", 9)
-        br = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+        br = New SolidBrush(Color.Black)
         'Setting of form
         bura = ""
         Me.Show()
-        Call FEM2Com.TimCal(0, bura)
+        Call TimCal(0, bura)
         Label1.Text = "計算実施中！"
         Label2.Text = "しばらくお待ちください。"
         Label3.Text = ""
@@ -2477,40 +2477,40 @@ Public Class FEM2Cal3
         Call ResFile1U()
         sbuf = "初期設定処理  "
         'Initial setting
-        Call FEM2Com.TimCal(1, bura)
+        Call TimCal(1, bura)
         sbuf = sbuf + bura
         gr.Clear(Color.White)
         gr.DrawString(sbuf, fnt, br, 1, 1)
         Dim wxmin(), wymin() As Single
-        ReDim wxmin(FEM2Com.Npoint), wymin(FEM2Com.Npoint)
-        Call FEM2Com.AxisValueTreat(wxmin, wymin)
+        ReDim wxmin(Npoint), wymin(Npoint)
+        Call AxisValueTreat(wxmin, wymin)
         ' Starts from identity numbering, so mh is the band width of the input order, which
         ' PnumImproveNew must beat.
-        ReDim FEM2Com.Kcomp(FEM2Com.Npoint), FEM2Com.KRcomp(FEM2Com.Npoint)
-        For i = 1 To FEM2Com.Npoint
-            FEM2Com.Kcomp(i) = i
+        ReDim Kcomp(Npoint), KRcomp(Npoint)
+        For i = 1 To Npoint
+            Kcomp(i) = i
         Next i
-        Call FEM2Com.BandWidth2(mh, FEM2Com.Kcomp)
+        Call BandWidth2(mh, Kcomp)
         Call PnumImproveNew(mb, mh, wxmin, wymin)
-        System.Windows.Forms.Application.DoEvents()
+        Application.DoEvents()
         ' InitialSet1 sets Nall, Nvar and the work arrays. InitialSet2 needs Nall and the final
         ' Kcomp and KRcomp, so this order is fixed.
         Call InitialSet1()
-        Call FEM2Com.TrSet()
+        Call TrSet()
         Call InitialSet2(mb)
         Call ResFile2U(mb)
         'Element calculation and assembly of stiffness matrix
         Dim kslope As Integer
         kslope = 0
-        If FEM2Com.Ntype <> 3 And FEM2Com.Nslope > 0 Then
+        If Ntype <> 3 And Nslope > 0 Then
             kslope = 1
         End If
         T = 0.0F
         ' Each pass advances T by w2inc = 0.8 / NKmax: 20 % after assembly and 80 % after the
         ' solve. NKmax = 4 gives 0.04, then 0.2, on the first pass. The bar stays at or below 80
         ' here until output sets 100.
-        w2inc = 0.8 / FEM2Com.NKmax
-        For nk = 1 To FEM2Com.NKmax
+        w2inc = 0.8 / NKmax
+        For nk = 1 To NKmax
             Call LoadSet()
             If KoutFA > 0 Then
                 SwK.Close()
@@ -2521,18 +2521,18 @@ Public Class FEM2Cal3
                 Exit Sub
             End If
             sbuf = "要素計算中   "
-            Call FEM2Com.TimCal(1, bura)
+            Call TimCal(1, bura)
             sbuf = sbuf + bura
             gr.Clear(Color.White)
             gr.DrawString(sbuf, fnt, br, 1, 1)
-            System.Windows.Forms.Application.DoEvents()
+            Application.DoEvents()
             kstx = 0
             'range of triangle stage
             isw = 0
             'KB initialize
             id = 0
             '# # # # #  Assembly of stiffness matrix  # # # # #
-            For ie = 1 To FEM2Com.Nelem
+            For ie = 1 To Nelem
                 ' id is the material cache and restarts at 0 each pass, so D is rebuilt. rmx,
                 ' rkmax, shforce and kgr receive e, h, ν and ud and must stay untouched between
                 ' elements.
@@ -2541,13 +2541,13 @@ Public Class FEM2Cal3
                 If kstx < 99 Then
                     kstx = kstx + 1
                 Else
-                    System.Windows.Forms.Application.DoEvents()
+                    Application.DoEvents()
                     kstx = 0
                 End If
             Next ie
             '# # # # #  Reset of stiffness matrix  # # # # #
             'Spring element control
-            If FEM2Com.Nspring > 0 Then Call SpringSet()
+            If Nspring > 0 Then Call SpringSet()
             'Set of slope fixed condition
             If kslope > 0 Then Call SlopeSet(mb)
             T = T + 0.2 * w2inc
@@ -2556,20 +2556,20 @@ Public Class FEM2Cal3
             '# # # # #  Set of displacement boundary  # # # # #
             '#  code : 0=free condition,1=fixed condition   #
             '# # # # # # # # # # # # # # # # # # # # # # # # #
-            For is1 = 1 To FEM2Com.Nbound
-                k = FEM2Com.Nrest(is1)
-                is2 = FEM2Com.Ndim * (FEM2Com.Kcomp(k) - 1)
-                For l = 1 To FEM2Com.Ndim
-                    If FEM2Com.Jdirect(is1, l) > 0 Then
+            For is1 = 1 To Nbound
+                k = Nrest(is1)
+                is2 = Ndim * (Kcomp(k) - 1)
+                For l = 1 To Ndim
+                    If Jdirect(is1, l) > 0 Then
                         'Setting to the Tf()
-                        xf = FEM2Com.Vdirect(is1, l)
+                        xf = Vdirect(is1, l)
                         mat = is2 + l
                         Call RestCond(mat, mb, xf)
                     End If
                 Next l
             Next is1
             'Reset of rline(x=0) fixed condition
-            If FEM2Com.Ntype = 4 Then
+            If Ntype = 4 Then
                 ' Axisymmetric nodes on the axis get their radial displacement fixed to zero.
                 Call RestRTreat(mb)
             End If
@@ -2577,24 +2577,24 @@ Public Class FEM2Cal3
             '   (a)triangle elim,(b)back substitution
             Call Solver1()
             Call Solver2(mb)
-            System.Windows.Forms.Application.DoEvents()
+            Application.DoEvents()
             'Revolve of slope set
             If kslope > 0 Then Call SlopeReset()
             T = T + 0.8 * w2inc
             progw = (1.0F - T) * Fw1 + T * Fw2
             ProgressBar1.Value = 100.0F * progw / Fw2
             tnow = Now
-            rto = TimeLap(FEM2Com.Timst, tnow)
+            rto = TimeLap(Timst, tnow)
             rto2 = 1.0F - T
             Call ReqTime(T, rto2, rto)
             ' Convergence test: max|Tf − Tfx| / max|Tfx| < EpsCalc, checked from the second pass.
             ' Tfx exists only when KindDPL > 0. It is updated in the same loop, so it equals the
             ' latest Tf on every exit.
-            If FEM2Com.NKmax > 1 Then
+            If NKmax > 1 Then
                 'Confirmation of convergence
                 diff = 0.0#
                 bmax = 0.0#
-                For i = 1 To FEM2Com.Nall
+                For i = 1 To Nall
                     rbuf = Math.Abs(Tf(i) - Tfx(i))
                     If rbuf > diff Then diff = rbuf
                     rbuf = System.Math.Abs(Tfx(i))
@@ -2607,7 +2607,7 @@ Public Class FEM2Cal3
                 '#############################################################
                 If nk > 1 Then
                     epsc = diff / bmax
-                    If epsc < FEM2Com.EpsCalc Then
+                    If epsc < EpsCalc Then
                         icheck = 1
                         iconv = nk
                         Exit For
@@ -2615,12 +2615,12 @@ Public Class FEM2Cal3
                 End If
                 ' Reaching NKmax sets iconv but not icheck, which leads to the non-convergence
                 ' message and no stress output.
-                If nk = FEM2Com.NKmax Then
+                If nk = NKmax Then
                     iconv = nk
                     Exit For
                 End If
                 ' Tf and Tk must be cleared because loads and assembly add into them.
-                For k = 1 To FEM2Com.Nall
+                For k = 1 To Nall
                     Tf(k) = 0.0#
                 Next k
                 For k = 1 To NumEff
@@ -2642,13 +2642,13 @@ Public Class FEM2Cal3
             Call ResFile3U(icheck, iconv, epsc)
             'Stress calculation and output
             Call StressCalc()
-            System.Windows.Forms.Application.DoEvents()
+            Application.DoEvents()
             'Reaction calulation
             Call BForceCalc()
-            System.Windows.Forms.Application.DoEvents()
+            Application.DoEvents()
             Call ResFile4()
             ProgressBar1.Value = 100
-            Call FEM2Com.TimCal(1, bura)
+            Call TimCal(1, bura)
             sbuf = "END   " + bura
             SwK.WriteLine(sbuf)
             SwK.Close()
@@ -2656,10 +2656,10 @@ Public Class FEM2Cal3
             Label2.Text = "計算結果をファイルへ出力しました。"
             Label3.Text = sbuf
             sbuf = "計算が終了しました。"
-            If FEM2Com.KindDPL > 0 Then
+            If KindDPL > 0 Then
                 sbuf = sbuf + vbCrLf + "繰返し計算回数" & Str(iconv)
             End If
-            sbuf = sbuf + vbCrLf + FEM2Com.CalcRes
+            sbuf = sbuf + vbCrLf + CalcRes
             MsgBox(sbuf, , "計算確認")
         End If
         fnt.Dispose()

@@ -45,7 +45,7 @@ Public Class FEM2Dat5
         Dim Str1 As String
         Dim I As Integer
 
-        Dim Fdebug1 As String = FEM2Com.DirOpen & "\FEM2Dat5debug1.dat"
+        Dim Fdebug1 As String = DirOpen & "\FEM2Dat5debug1.dat"
         Dim SW1 As StreamWriter = New StreamWriter(Fdebug1)   'デバッグルーチン１
         Str1 = "XY座標値（No.、X、Y）"
         SW1.WriteLine(Str1)
@@ -65,7 +65,7 @@ Public Class FEM2Dat5
         Dim Str1 As String
         Dim I As Integer
 
-        Dim Fdebug2 As String = FEM2Com.DirOpen & "\FEM2Dat5debug2.dat"
+        Dim Fdebug2 As String = DirOpen & "\FEM2Dat5debug2.dat"
         Dim SW1 As StreamWriter = New StreamWriter(Fdebug2)   'デバッグルーチン２
         Str1 = "全体座標値（No.、X、Y、Z）"
         SW1.WriteLine(Str1)
@@ -83,42 +83,42 @@ Public Class FEM2Dat5
         Dim I, K As Integer
 
         '仮の配列を作成して既設定の座標値荷重を移す
-        Dim In1 As Integer = FEM2Com.NforceA
+        Dim In1 As Integer = NforceA
         ' ReDim without Preserve below clears the shared arrays, so the existing loads are copied
         ' out here first.
         Dim XFA1(In1) As Single
         Dim YFA1(In1) As Single
-        Dim ForceA1(In1, FEM2Com.Ndim) As Single
-        For I = 1 To FEM2Com.NforceA
-            XFA1(I) = FEM2Com.XFA(I)
-            YFA1(I) = FEM2Com.YFA(I)
-            For K = 1 To FEM2Com.Ndim
-                ForceA1(I, K) = FEM2Com.ForceA(I, K)
+        Dim ForceA1(In1, Ndim) As Single
+        For I = 1 To NforceA
+            XFA1(I) = XFA(I)
+            YFA1(I) = YFA(I)
+            For K = 1 To Ndim
+                ForceA1(I, K) = ForceA(I, K)
             Next
         Next I
 
         '配列の大きさを節点数分大きく設定する
-        FEM2Com.NforceA = In1 + Nfp
-        ReDim FEM2Com.XFA(FEM2Com.NforceA)
-        ReDim FEM2Com.YFA(FEM2Com.NforceA)
-        ReDim FEM2Com.ForceA(FEM2Com.NforceA, FEM2Com.Ndim)
+        NforceA = In1 + Nfp
+        ReDim XFA(NforceA)
+        ReDim YFA(NforceA)
+        ReDim ForceA(NforceA, Ndim)
 
         '仮の配列から持ってきた値を設定する
         For I = 1 To In1
-            FEM2Com.XFA(I) = XFA1(I)
-            FEM2Com.YFA(I) = YFA1(I)
-            For K = 1 To FEM2Com.Ndim
-                FEM2Com.ForceA(I, K) = ForceA1(I, K)
+            XFA(I) = XFA1(I)
+            YFA(I) = YFA1(I)
+            For K = 1 To Ndim
+                ForceA(I, K) = ForceA1(I, K)
             Next
         Next I
 
         '新しい節点荷重を追加設定する
         For I = 1 To Nfp
             In1 = In1 + 1
-            FEM2Com.XFA(In1) = Xfp(I)
-            FEM2Com.YFA(In1) = Yfp(I)
+            XFA(In1) = Xfp(I)
+            YFA(In1) = Yfp(I)
             ' Only the first force component is set. The others stay at the zero left by ReDim.
-            FEM2Com.ForceA(In1, 1) = Fpoint
+            ForceA(In1, 1) = Fpoint
         Next I
 
     End Sub
@@ -153,7 +153,7 @@ Public Class FEM2Dat5
         For I = 1 To Nfp
             Xtemp = Xfp(I)
             Ytemp = Yfp(I)
-            Call FEM2Com.ElemFA(ki, Xtemp, Ytemp)  '特異面内にあるか
+            Call ElemFA(ki, Xtemp, Ytemp)  '特異面内にあるか
             ' Stops at the first point that ElemFA reports with ki = 0 and leaves the remaining
             ' points unchecked.
             If ki = 0 Then
@@ -261,7 +261,7 @@ Public Class FEM2Dat5
     Private Sub FEM2Dat5_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim I As Integer
 
-        Fx = FEM2Com.DirOpen & "\FEM2Dat5.tmp"
+        Fx = DirOpen & "\FEM2Dat5.tmp"
 
         '前回データの読み込み
         Try
@@ -339,8 +339,8 @@ Public Class FEM2Dat5
         If myAnswer = MsgBoxResult.Yes Then
             '座標位置荷重をコモンに追加する
             FADatSet2()
-            FEM2Com.KdataChange = 1
-            MsgBox("新しい座標値荷重を入力データに追加しました。" & FEM2Com.Cr & "入力データファイルへの保存が必要です!", MsgBoxStyle.OkOnly, _
+            KdataChange = 1
+            MsgBox("新しい座標値荷重を入力データに追加しました。" & Cr & "入力データファイルへの保存が必要です!", MsgBoxStyle.OkOnly, _
                 "矩形分布荷重の換算処理終了")
         End If
 

@@ -469,7 +469,7 @@ Public Class FEM2Dat6
     ''' whatever values were read before it.
     ''' </summary>
     Private Sub FEM2Dat6_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Fx = FEM2Com.DirOpen & "\FEM2Dat6.tmp"
+        Fx = DirOpen & "\FEM2Dat6.tmp"
         Try
             Dim i As Integer
             Using stfile As New System.IO.StreamReader(Fx)
