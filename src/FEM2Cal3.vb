@@ -301,7 +301,7 @@ Public Class FEM2Cal3
             ' ud / AccGrav is the mass density and kgr the angular speed 2π·RevPS. RevPS = 10
             ' gives ω² ≈ 3948.
             shforce = ud / AccGrav
-            kgr = 6.283185F * RevPS
+            kgr = Dpai * RevPS
             time1 = kgr * kgr
         End If
         m = 0
@@ -324,7 +324,7 @@ Public Class FEM2Cal3
                     Case Is < 3
                         wf = wf * h
                     Case Is = 4
-                        wf = wf * 6.283185F * XG(m)
+                        wf = wf * Dpai * XG(m)
                     Case Else
                 End Select
                 If istage = 0 Then
@@ -435,7 +435,7 @@ Public Class FEM2Cal3
                     Case Is < 3
                         weig = weig * h
                     Case Is = 4
-                        weig = weig * 6.283185F * XG(kg)
+                        weig = weig * Dpai * XG(kg)
                 End Select
                 Call BMatrix(kg)
                 For ks = 1 To Nstress
@@ -1732,7 +1732,7 @@ Public Class FEM2Cal3
         If Ntype < 3 Then
             b3 = WeightG(ig)
         Else
-            b3 = 6.283185F * rls * WeightG(ig)
+            b3 = Dpai * rls * WeightG(ig)
         End If
     End Sub
 

@@ -1110,15 +1110,15 @@ Module FEM2Com
     End Sub
 
     ''' <summary>
-    ''' ix is 0 when nothing changed; otherwise it is the MsgBox answer. 6 is Yes, which discards
-    ''' the changes and clears the flag; 7 is No.
+    ''' ix is 0 when nothing changed; otherwise it is the MsgBox answer. Yes discards the changes
+    ''' and clears the flag.
     ''' </summary>
     Public Sub DataStoreCheck(ByRef ix As Integer)
         ix = 0
         If KdataChange > 0 Then
             Dim msg As String = Fm & "ファイルが変更されていますが、保存なしでよいですか？"
             ix = MsgBox(msg, MsgBoxStyle.YesNo, "データ変更の警告")
-            If ix = 6 Then
+            If ix = MsgBoxResult.Yes Then
                 KdataChange = 0
             End If
         End If
@@ -2170,11 +2170,10 @@ Module FEM2Com
     ''' </summary>
     Private Sub ErrorDisp(ByVal kind As Integer, ByVal num As Integer, ByRef abuf() As String)
         Dim msg As String
-        Dim crlf As String = vbCrLf
         msg = ""
         Dim i As Integer
         For i = 1 To num
-            msg = msg & abuf(i) & crlf
+            msg = msg & abuf(i) & vbCrLf
         Next
         If kind > 0 Then
             msg &= "データチェックを打切りました！！"

@@ -1398,7 +1398,7 @@ Public Class FEM2Dat2
 
         StrB = ""
         StrE = "データ入力が間違っています！"
-        StrD = Chr(13) & Chr(10) : Itr = 0
+        StrD = vbCrLf : Itr = 0
         ' Stores the grid first, which can delete marked rows, so the numbers asked for refer to
         ' the rows after deletion.
         Select Case KStage

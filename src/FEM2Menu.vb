@@ -22,7 +22,7 @@ Public Class FEM2Menu
         '使用順のファイルを開く  ############################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored = 7 Then Exit Sub
+        If DataStored = MsgBoxResult.No Then Exit Sub
         Fm = UFileB(i)
         InOut = 0
         Dim AnalDat6 As AnalDat6 = New AnalDat6
@@ -91,9 +91,9 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        ' The action goes ahead only when DataStoreCheck reports a value other than 7. The load,
+        ' The action goes ahead only when DataStoreCheck reports an answer other than No. The load,
         ' calculation, result-view and exit menus all use this same gate.
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             ' InOut 0 goes with reading a data file, 1 with saving and 2 with Therm2D input, as
             ' the three callers here show. It is set before AnalDat6 is created.
             InOut = 0
@@ -169,7 +169,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             InOut = 2
             Dim AnalDat6 As AnalDat6 = New AnalDat6
             AnalDat6.Show()
@@ -230,7 +230,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             Dim FEM2Calc As FEM2Calc = New FEM2Calc
             FEM2Calc.Show()
         End If
@@ -243,7 +243,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             ' KindPost picks the result view: 1 contour, 2 displacement, 3 rounding of results, 4
             ' key values. It is set before FEM2Post is created.
             KindPost = 1
@@ -259,7 +259,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             KindPost = 2
             Dim FEM2Post As FEM2Post = New FEM2Post
             FEM2Post.Show()
@@ -273,7 +273,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             KindPost = 3
             Dim FEM2Post As FEM2Post = New FEM2Post
             FEM2Post.Show()
@@ -288,7 +288,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             KindPost = 4
             Dim FEM2Post As FEM2Post = New FEM2Post
             FEM2Post.Show()
@@ -303,7 +303,7 @@ Public Class FEM2Menu
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
         ' End stops the program at once, so no form closing events run.
-        If DataStored <> 7 Then End
+        If DataStored <> MsgBoxResult.No Then End
     End Sub
 
     Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
@@ -345,7 +345,7 @@ Public Class FEM2Menu
         '########################################
         Dim DataStored As Integer
         DataStoreCheck(DataStored)
-        If DataStored <> 7 Then
+        If DataStored <> MsgBoxResult.No Then
             Dim FEM2Vol As FEM2Vol = New FEM2Vol
             FEM2Vol.Show()
         End If
