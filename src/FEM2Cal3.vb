@@ -269,7 +269,7 @@ Public Class FEM2Cal3
     ''' </summary>
     Private Sub CoeffMatrix(ByVal ie As Integer, ByVal istage As Integer, ByVal h As Double, ByRef rnu As Double, ByVal ud As Double)
         'Stiffness calculation and B*Db
-        Dim klor, kup As Integer
+        Dim klow, kup As Integer
         Dim kgr, rjac, shape1, shforce, sux, suy, time1 As Double
         Dim i, id, j, je, js, k, kd, ks, kv, m, n As Integer
         Dim wf, wfx As Double
@@ -282,15 +282,15 @@ Public Class FEM2Cal3
             ' (axial), and plane types both.
             Select Case Ntype
                 Case Is = 3
-                    klor = 1
+                    klow = 1
                     kup = 1
                     gravx(1) = GravMulti(1)
                 Case Is = 4
-                    klor = 2
+                    klow = 2
                     kup = 2
                     gravx(2) = GravMulti(1)
                 Case Else
-                    klor = 1
+                    klow = 1
                     kup = 2
                     gravx(1) = GravMulti(1)
                     gravx(2) = GravMulti(2)
@@ -339,7 +339,7 @@ Public Class FEM2Cal3
                             je = NNelem(ie, id)
                             js = Ndim * (Kcomp(je) - 1)
                             shape1 = wfx * Shape(id)
-                            For k = klor To kup
+                            For k = klow To kup
                                 n = js + k
                                 Tf(n) = Tf(n) + shape1 * gravx(k)
                             Next k
@@ -2456,7 +2456,7 @@ Public Class FEM2Cal3
         Dim xf, diff, bmax, rbuf, epsc As Double
         Dim rmx, rkmax, shforce, kgr As Double
         Dim tnow As Date
-        Dim sbuf, bura As String
+        Dim sbuf, timn As String
         Dim gr As Graphics
         Dim fnt As Font
         Dim br As Brush
@@ -2464,9 +2464,9 @@ Public Class FEM2Cal3
         fnt = New Font("ＭＳ ゴシック", 9)
         br = New SolidBrush(Color.Black)
         'Setting of form
-        bura = ""
+        timn = ""
         Me.Show()
-        Call TimCal(0, bura)
+        Call TimCal(0, timn)
         Label1.Text = "計算実施中！"
         Label2.Text = "しばらくお待ちください。"
         Label3.Text = ""
@@ -2477,8 +2477,8 @@ Public Class FEM2Cal3
         Call ResFile1U()
         sbuf = "初期設定処理  "
         'Initial setting
-        Call TimCal(1, bura)
-        sbuf = sbuf + bura
+        Call TimCal(1, timn)
+        sbuf = sbuf + timn
         gr.Clear(Color.White)
         gr.DrawString(sbuf, fnt, br, 1, 1)
         Dim wxmin(), wymin() As Single
@@ -2521,8 +2521,8 @@ Public Class FEM2Cal3
                 Exit Sub
             End If
             sbuf = "要素計算中   "
-            Call TimCal(1, bura)
-            sbuf = sbuf + bura
+            Call TimCal(1, timn)
+            sbuf = sbuf + timn
             gr.Clear(Color.White)
             gr.DrawString(sbuf, fnt, br, 1, 1)
             Application.DoEvents()
@@ -2648,8 +2648,8 @@ Public Class FEM2Cal3
             Application.DoEvents()
             Call ResFile4()
             ProgressBar1.Value = 100
-            Call TimCal(1, bura)
-            sbuf = "END   " + bura
+            Call TimCal(1, timn)
+            sbuf = "END   " + timn
             SwK.WriteLine(sbuf)
             SwK.Close()
             Label1.Text = "計算終了！"

@@ -157,7 +157,7 @@ Public Class FEM2DDraw
         Dim sstr As String
         Dim sx, sy, xdp, ydp, Rate, r1, Diam As Single
         Dim Sx1, Sy1, Sxs, Sys, Xp, Yp As Single
-        Dim nelem1 As Integer
+        Dim node8 As Integer
         Dim Kax As Integer, Na1 As Integer
 
         Dim S, T, Sxe, Sye, Sxb, Syb As Single
@@ -176,7 +176,7 @@ Public Class FEM2DDraw
         Dim fontS As New Font("ＭＳ ゴシック", KnumSize)
         Dim fontSb As New Font("ＭＳ ゴシック", KnumSb, FontStyle.Bold)
         Dim fontT As New Font("ＭＳ ゴシック", 10)
-        Dim hou As Brush = New SolidBrush(Color.Black)
+        Dim blackBrush As Brush = New SolidBrush(Color.Black)
         Dim numBrush As Brush = New SolidBrush(Color.Violet)
         Dim penR As Pen = New Pen(Color.Black, 3)
 
@@ -200,7 +200,7 @@ Public Class FEM2DDraw
             sstr = sstr + "    Z座標 " + Str(YaxisMin) + "～" + Str(YaxisMax)
         End If
         If Kaxis > 0 Then sstr = sstr + "      ＜右直角回転で表示＞"
-        GR.DrawString(sstr, fontT, hou, 10, 10)
+        GR.DrawString(sstr, fontT, blackBrush, 10, 10)
 
         For Pe = KE1 To KE2
 
@@ -254,7 +254,7 @@ Public Class FEM2DDraw
                 Sxe = 0 : Sxb = 0 : Sye = 0 : Syb = 0
                 ' The outline pen starts at node 8 so that the first segment drawn, 8 to 1, closes
                 ' the element.
-                nelem1 = NNelem(Pe, 8) : Sx1 = X(nelem1) : Sy1 = Y(nelem1)
+                node8 = NNelem(Pe, 8) : Sx1 = X(node8) : Sy1 = Y(node8)
                 Call XYCalc2(Kaxis, Sx1, Sy1)
                 For num = 1 To 8
                     na = NNelem(Pe, num)
@@ -267,7 +267,7 @@ Public Class FEM2DDraw
                     Sxs = X(na) : Sys = Y(na)
                     Call XYCalc2(Kaxis, Sxs, Sys)
                     '節点番号表示
-                    If KdispPNum > 0 Then GR.DrawString(LTrim(na), fontS, hou, Sxs, Sys)
+                    If KdispPNum > 0 Then GR.DrawString(LTrim(na), fontS, blackBrush, Sxs, Sys)
                     If KdispBound > 0 Then
                         If KpointBound(na) = 1 Then
                             r1 = 4.00 : Diam = 2 * r1
@@ -328,7 +328,7 @@ Public Class FEM2DDraw
                 '要素番号，材料番号表示
                 If KdispENum > 0 Then
                     Call XYCalc2(Kaxis, Sxe, Sye)
-                    GR.DrawString(LTrim(Pe), fontSb, hou, Sxe, Sye)
+                    GR.DrawString(LTrim(Pe), fontSb, blackBrush, Sxe, Sye)
                 End If
                 If KdispMNum > 0 Then
                     Call XYCalc2(Kaxis, Sxb, Syb)
@@ -348,18 +348,18 @@ Public Class FEM2DDraw
                 S = 0.3 : T = -0.3
                 ShapeFuncS(S, T, shapeb)
                 Sxe = 0 : Sxb = 0 : Sye = 0 : Syb = 0
-                nelem1 = NNelem(Pe, 8)
+                node8 = NNelem(Pe, 8)
                 For num = 1 To 8
                     na = NNelem(Pe, num)
                     Sxe += shape(num) * X(na) : Sye += shape(num) * Y(na)
                     Sxb += shapeb(num) * X(na) : Syb += shapeb(num) * Y(na)
                     Sxs = X(na) : Sys = Y(na)
                     Call XYCalc2(Kaxis, Sxs, Sys)
-                    GR.DrawString(LTrim(na), fontS, hou, Sxs, Sys)
+                    GR.DrawString(LTrim(na), fontS, blackBrush, Sxs, Sys)
                 Next num
                 '要素番号，材料番号表示
                 Call XYCalc2(Kaxis, Sxe, Sye)
-                GR.DrawString(LTrim(Pe), fontSb, hou, Sxe, Sye)
+                GR.DrawString(LTrim(Pe), fontSb, blackBrush, Sxe, Sye)
                 Call XYCalc2(Kaxis, Sxb, Syb)
                 GR.DrawString(LTrim(NumMat(Pe)), fontSb, numBrush, Sxb, Syb)
             End If
@@ -397,7 +397,7 @@ Public Class FEM2DDraw
         KdispMStore(Nstore) = KdispMNum : KmouseEStore(Nstore) = KmouseElem : KsizeStore(Nstore) = KnumSize
         KRStore(Nstore) = KspecR : KdispBStore(Nstore) = KdispBound : KdispLStore(Nstore) = KdispLoad
         KdispSpStore(Nstore) = KdispSpring
-        fontS.Dispose() : fontSb.Dispose() : fontT.Dispose() : hou.Dispose() : numBrush.Dispose() : penR.Dispose()
+        fontS.Dispose() : fontSb.Dispose() : fontT.Dispose() : blackBrush.Dispose() : numBrush.Dispose() : penR.Dispose()
         Application.DoEvents()
         Exit Sub
     End Sub

@@ -555,7 +555,7 @@ Public Class FEM2DDraw2
     ''' </summary>
     Private Sub EDatStoreS(ByRef kh As Integer)
         Dim i As Integer
-        Dim mail As String
+        Dim msg As String
         Dim m As Integer
 
         m = Val(Dtx.Rows(0)(0))
@@ -565,8 +565,8 @@ Public Class FEM2DDraw2
         ' Val returns 0 for text it cannot read, so blank or non-numeric entries are rejected here
         ' along with an explicit 0.
         If m = 0 Then
-            mail = "材料番号が間違っています！"
-            MsgBox(mail, , "入力エラー")
+            msg = "材料番号が間違っています！"
+            MsgBox(msg, , "入力エラー")
             ' kh = -1 makes Button1_Click return without closing the form, so the entry can be
             ' corrected. No element has been changed at this point.
             kh = -1
@@ -1068,7 +1068,7 @@ Public Class FEM2DDraw2
         Dim Ns As Integer
         Dim Ndnew As Integer
         Dim j1 As Integer
-        Dim meigara As String
+        Dim cellText As String
 
 
         '
@@ -1088,22 +1088,22 @@ Public Class FEM2DDraw2
                     ' How column j1 maps to storage depends on Ntype. For Ntype 3, column 2 is the
                     ' normal load. Otherwise columns 1 to 3 are the side nodes and columns 4 and 5
                     ' are the loads.
-                    meigara = Dtx.Rows(i)(j1)
+                    cellText = Dtx.Rows(i)(j1)
                     Select Case j1
                         Case 1
-                            KPsurf(Ns, 1) = Val(meigara)
+                            KPsurf(Ns, 1) = Val(cellText)
                         Case 2
                             If Ntype = 3 Then
-                                Pnorm(Ns) = Val(meigara)
+                                Pnorm(Ns) = Val(cellText)
                             Else
-                                KPsurf(Ns, 2) = Val(meigara)
+                                KPsurf(Ns, 2) = Val(cellText)
                             End If
                         Case 3
-                            KPsurf(Ns, 3) = Val(meigara)
+                            KPsurf(Ns, 3) = Val(cellText)
                         Case 4
-                            Pnorm(Ns) = Val(meigara)
+                            Pnorm(Ns) = Val(cellText)
                         Case 5
-                            Ptang(Ns) = Val(meigara)
+                            Ptang(Ns) = Val(cellText)
                     End Select
                 Next
             Next
@@ -1141,24 +1141,24 @@ Public Class FEM2DDraw2
 
             For j1 = 1 To Nd
 
-                meigara = CStr(Dtx.Rows(Ndata)(j1))
+                cellText = CStr(Dtx.Rows(Ndata)(j1))
 
                 Select Case j1
 
                     Case 1
-                        KPsurf(Ndnew, 1) = Val(meigara)
+                        KPsurf(Ndnew, 1) = Val(cellText)
                     Case 2
                         If Ntype = 3 Then
-                            Pnorm(Ndnew) = Val(meigara)
+                            Pnorm(Ndnew) = Val(cellText)
                         Else
-                            KPsurf(Ndnew, 2) = Val(meigara)
+                            KPsurf(Ndnew, 2) = Val(cellText)
                         End If
                     Case 3
-                        KPsurf(Ndnew, 3) = Val(meigara)
+                        KPsurf(Ndnew, 3) = Val(cellText)
                     Case 4
-                        Pnorm(Ndnew) = Val(meigara)
+                        Pnorm(Ndnew) = Val(cellText)
                     Case 5
-                        Ptang(Ndnew) = Val(meigara)
+                        Ptang(Ndnew) = Val(cellText)
                 End Select
             Next
 

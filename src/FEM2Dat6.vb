@@ -25,20 +25,20 @@ Public Class FEM2Dat6
     ''' calling this.
     ''' </summary>
     Private Sub AreaCalcPL(ByRef area As Single, ByVal xebuf() As Single, ByVal yebuf() As Single)
-        Dim i, j, king As Integer
+        Dim i, j, kg As Integer
         Dim dj, dj2, sg, tg As Single
         Dim dsb(8), dtb(8) As Single
         Dim shb(8) As Single
         area = 0
-        king = 0
+        kg = 0
         For i = 1 To Ngaus
             sg = PosGaus(i)
             For j = 1 To Ngaus
                 tg = PosGaus(j)
-                king = king + 1
+                kg = kg + 1
                 ShapeFunc2DL(sg, tg, shb, dsb, dtb)
-                ' king counts the Gauss points from 1 to 9 and is used only in the error message.
-                JacobElem2DL(king, dj, xebuf, yebuf, dsb, dtb)
+                ' kg counts the Gauss points from 1 to 9 and is used only in the error message.
+                JacobElem2DL(kg, dj, xebuf, yebuf, dsb, dtb)
                 dj2 = dj * WeightG(i) * WeightG(j)
                 area = area + dj2
             Next
@@ -100,13 +100,13 @@ Public Class FEM2Dat6
     ''' </summary>
     Private Sub FADatSet2()
         Dim i, j As Integer
-        Dim nise As Integer = NforceA
+        Dim nfa As Integer = NforceA
         ' ReDim without Preserve clears the arrays, and ReDim Preserve can only resize the last
         ' dimension of ForceA. The old loads are therefore copied out here and copied back after
         ' the resize.
-        Dim xfc(nise) As Single
-        Dim yfc(nise) As Single
-        Dim fac(nise, Ndim) As Single
+        Dim xfc(nfa) As Single
+        Dim yfc(nfa) As Single
+        Dim fac(nfa, Ndim) As Single
         For i = 1 To NforceA
             xfc(i) = XFA(i)
             yfc(i) = YFA(i)
@@ -118,7 +118,7 @@ Public Class FEM2Dat6
         ReDim XFA(NforceA)
         ReDim YFA(NforceA)
         ReDim ForceA(NforceA, Ndim)
-        For i = 1 To nise
+        For i = 1 To nfa
             XFA(i) = xfc(i)
             YFA(i) = yfc(i)
             For j = 1 To Ndim
@@ -126,11 +126,11 @@ Public Class FEM2Dat6
             Next
         Next
         For i = 1 To Nfp
-            nise = nise + 1
-            XFA(nise) = Xfp(i)
-            YFA(nise) = Yfp(i)
+            nfa = nfa + 1
+            XFA(nfa) = Xfp(i)
+            YFA(nfa) = Yfp(i)
             ' Only component 1 is set; the other Ndim components stay at the zero left by ReDim.
-            ForceA(nise, 1) = Fpoint(i)
+            ForceA(nfa, 1) = Fpoint(i)
         Next
     End Sub
     Private Sub JacobElem2DL(ByVal kg As Integer, ByRef dj As Single, ByVal xeb() As Single, ByVal yeb() As Single, ByVal dsb() As Single, ByVal dtb() As Single)

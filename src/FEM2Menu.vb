@@ -158,8 +158,8 @@ Public Class FEM2Menu
         '########################################
         '#                     データチェック  ##
         '########################################
-        Dim DataStored As Integer
-        DataCheck(1, DataStored)
+        Dim num As Integer
+        DataCheck(1, num)
 
     End Sub
     Private Sub MenuFile9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFile9.Click

@@ -19,16 +19,16 @@ Public Class FEM2Pos1
         ' are kept.
         Select Case Ntype
             Case 1
-                Jpos = 2  '  数値データの最大値(変数数）
+                jpos = 2  '  数値データの最大値(変数数）
                 NumType = 7  '  ファイルの行数
             Case 2  '  2次元平面
-                Jpos = 2  '  数値データの最大値(変数数）
+                jpos = 2  '  数値データの最大値(変数数）
                 NumType = 8  '  ファイルの行数
             Case 3
-                Jpos = 3  '  数値データの最大値(変数数）
+                jpos = 3  '  数値データの最大値(変数数）
                 NumType = 9  '  ファイルの行数
             Case 4  '  軸対称初場
-                Jpos = 2  '  数値データの最大値(変数数）
+                jpos = 2  '  数値データの最大値(変数数）
                 NumType = 8  '  ファイルの行数
         End Select
         ' If the marker is never found, the loop stops at end of file. The later reads then return
@@ -40,9 +40,9 @@ Public Class FEM2Pos1
         Res = Lin
         Lin = myReader.ReadLine()
         Res = Res & Cr & Lin
-        ' These Jpos lines are read and dropped and never reach Res. Type 3 skips 3 lines and
+        ' These jpos lines are read and dropped and never reach Res. Type 3 skips 3 lines and
         ' keeps 9; the other types skip 2 and keep 7 or 8.
-        For ii = 1 To Jpos
+        For ii = 1 To jpos
             Lin = myReader.ReadLine()
         Next ii
         For ii = 1 To NumType

@@ -372,7 +372,7 @@ Public Class FEM2Pos4
         Dim x1, y1, x2, y2 As Single
         Dim blackPen As Pen = New Pen(Color.Black)
 
-        Kran = 0
+        kran = 0
         blackPen.Width = LineWidth
         For k = k1 To k2
             If KdrawElem(k) > 0 Then
@@ -381,12 +381,12 @@ Public Class FEM2Pos4
                 n1 = NNelem(k, 8)
                 x1 = Xscreen(n1)
                 y1 = Yscreen(n1)
-                XYCalc2(Kran, x1, y1)
+                XYCalc2(kran, x1, y1)
                 For i = 1 To 8
                     n2 = NNelem(k, i)
                     x2 = Xscreen(n2)
                     y2 = Yscreen(n2)
-                    XYCalc2(Kran, x2, y2)
+                    XYCalc2(kran, x2, y2)
                     gr.DrawLine(blackPen, x1, y1, x2, y2)
                     x1 = x2
                     y1 = y2
@@ -402,18 +402,18 @@ Public Class FEM2Pos4
         Dim bluePen As Pen = New Pen(Color.Blue)
 
         bluePen.Width = LineWidth
-        Kran = 0
+        kran = 0
         For k = k1 To k2
             If KdrawElem(k) > 0 Then
                 n1 = NNelem(k, 8)
                 x1 = Xscreen2(n1)
                 y1 = Yscreen2(n1)
-                XYCalc2(Kran, x1, y1)
+                XYCalc2(kran, x1, y1)
                 For i = 1 To 8
                     n2 = NNelem(k, i)
                     x2 = Xscreen2(n2)
                     y2 = Yscreen2(n2)
-                    XYCalc2(Kran, x2, y2)
+                    XYCalc2(kran, x2, y2)
                     gr.DrawLine(bluePen, x1, y1, x2, y2)
                     x1 = x2
                     y1 = y2
@@ -981,21 +981,21 @@ Public Class FEM2Pos4
         Dim buf, strb As String
         Dim font1 As New Font("ＭＳ ゴシック", 12)
         Dim font2 As New Font("ＭＳ ゴシック", 10)
-        Dim myname As New SolidBrush(Color.Black)
+        Dim blackBrush As New SolidBrush(Color.Black)
 
-        grs.DrawString(Title, font1, myname, 20.0F, 20.0F)
+        grs.DrawString(Title, font1, blackBrush, 20.0F, 20.0F)
 
         buf = LabBuf
 
-        grs.DrawString(buf, font2, myname, 20.0F, 40.0F)
+        grs.DrawString(buf, font2, blackBrush, 20.0F, 40.0F)
         strb = "変位作画の倍率" + Str(DispRatio)
 
-        grs.DrawString(strb, font2, myname, 20.0F, 60.0F)
+        grs.DrawString(strb, font2, blackBrush, 20.0F, 60.0F)
         ' The picture is printed at 600 by 450 whatever the window size.
         grs.DrawImage(PictureBox1.Image, 20, 80, 600, 450)
         font1.Dispose()
         font2.Dispose()
-        myname.Dispose()
+        blackBrush.Dispose()
     End Sub
 
     Private Sub FEM2Pos4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
