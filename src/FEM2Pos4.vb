@@ -53,10 +53,9 @@ Public Class FEM2Pos4
     End Sub
 
     Private Sub DrawExecute(ByRef gr As Graphics)
-        Dim i, k, nst, xscrb, yscrb As Integer
+        Dim i, k, nst As Integer
         Dim wscr, rlen, rrmax, deltamax As Single
         Dim xminb, xmaxb, yminb, ymaxb As Single
-        Dim xmin3, xmax3, ymin3, ymax3 As Single
         Dim dpix, dpiy, wdraw, hdraw As Single
 
         dpix = gr.DpiX
@@ -264,7 +263,7 @@ Public Class FEM2Pos4
     '
     Private Sub MousePointDisp(ByRef gr As Graphics, ByRef xsb() As Single, ByRef ysb() As Single)
         Dim nk, nlen As Integer
-        Dim diam, xcenter, ycenter, xb, yb, xlabel, ylabel, dnode As Single
+        Dim diam, xcenter, ycenter, xb, yb, dnode As Single
         Dim colorα As Pen = New Pen(Color.Purple)
         Dim strb As String
 
@@ -440,7 +439,7 @@ Public Class FEM2Pos4
 
     Private Sub TmatrixCalB(ByVal xs As Single, ByVal ys As Single, ByVal zs As Single,
                         ByVal xr As Single, ByVal yr As Single, ByVal zr As Single)
-        Dim i, j, k, ipvt As Integer
+        Dim i, j, k As Integer
         Dim wr, zt, wxr, wyr, wzr, wij(4, 4), zw1(4, 4), zw2(4, 4), zw3(4, 4) As Single
 
         ' ReDim zeroes TransMat before it is filled.
@@ -584,7 +583,6 @@ Public Class FEM2Pos4
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim k As Integer
         Dim nk, ioption As Integer
 
         If Nstore > 0 Then
@@ -699,7 +697,7 @@ Public Class FEM2Pos4
             Case Windows.Forms.MouseButtons.Right       '########## Program_Addition ##########
 
                 Dim x, y As Single
-                Dim xs, ys, xb, yb As Single
+                Dim xs, ys As Single
                 Dim nk As Integer
 
                 ' Pan and zoom are undone here so the search runs in bitmap coordinates. With
@@ -1018,7 +1016,6 @@ Public Class FEM2Pos4
     End Sub
 
     Private Sub FEM2Pos4_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim i As Integer
 
         ReDim Xmouse(2) : ReDim Ymouse(2)
 

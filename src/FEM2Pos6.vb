@@ -175,7 +175,7 @@ Public Class FEM2Pos6
     End Sub
     Private Sub DrawExecute(ByRef gr As Graphics)
         Dim xt, yt As String
-        Dim dxr, dyr, scalex, scaley As Single
+        Dim scalex, scaley As Single
         Dim ibuf As Integer
         Dim Lx, Ly As Single
         Dim dxb, dyb As Single
@@ -298,9 +298,9 @@ Public Class FEM2Pos6
         Next
     End Sub
     Private Sub MousePointDisp(ByRef gr As Graphics)
-        Dim kx, ky, k1, kp, kdm, kk, kdd As Integer
-        Dim ddm, ddd As Integer
-        Dim dis1, xx, yy, d1, d2, ratio, xtmp, ytmp, xlo, ylo As Single
+        Dim kp, kdm, kk As Integer
+        Dim ddm As Integer
+        Dim dis1, xx, yy, d1, d2, xtmp, ytmp, xlo As Single
         Dim dmm(2) As Single
         Dim ba, ka, ki As String
         Dim pen As New Pen(Color.Purple)
@@ -436,7 +436,7 @@ Public Class FEM2Pos6
     End Sub
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
         Handles PictureBox1.MouseDown
-        Dim kpt2, k1 As Integer
+        Dim kpt2 As Integer
         Select Case e.Button
             Case System.Windows.Forms.MouseButtons.Left
                 ' Presses on the edge pixel or outside the box start no drag.

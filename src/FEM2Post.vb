@@ -1,7 +1,7 @@
 Public Class FEM2Post
     Private Sub ResDataKeyDisp()
         Dim s As String = ""
-        Dim Nrow, ib, i As Integer
+        Dim Nrow, ib As Integer
         Dim sr As System.IO.StreamReader
 
         Select Case Ntype
