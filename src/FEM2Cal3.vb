@@ -270,7 +270,7 @@ Public Class FEM2Cal3
     Private Sub CoeffMatrix(ByVal ie As Integer, ByVal istage As Integer, ByVal h As Double, ByRef rnu As Double, ByVal ud As Double)
         'Stiffness calculation and B*Db
         Dim klow, kup As Integer
-        Dim kgr, rjac, shape1, shforce, sux, suy, time1 As Double
+        Dim kgr, rjac, shape1, shforce, sux, suy, omega2 As Double
         Dim i, id, j, je, js, k, kd, ks, kv, m, n As Integer
         Dim wf, wfx As Double
         Dim sgx, sgy, sgxy, sgxz, sgyz As Double
@@ -302,7 +302,7 @@ Public Class FEM2Cal3
             ' gives ω² ≈ 3948.
             shforce = ud / AccGrav
             kgr = Dpai * RevPS
-            time1 = kgr * kgr
+            omega2 = kgr * kgr
         End If
         m = 0
         For i = 1 To Ngaus
@@ -351,7 +351,7 @@ Public Class FEM2Cal3
                             js = Ndim * (Kcomp(je) - 1) + 1
                             shape1 = shforce * Shape(id) * wf
                             ' Centrifugal load ρ·ω²·r·N·w on the radial DOF.
-                            Tf(js) = Tf(js) + shape1 * time1 * XG(m)
+                            Tf(js) = Tf(js) + shape1 * omega2 * XG(m)
                         Next id
                     End If
                 End If
@@ -1148,7 +1148,7 @@ Public Class FEM2Cal3
                 ' Example: s = 0.2 with Dratio 0.1 tries 0.18 and 0.22. If 0.22 wins, Dratio
                 ' becomes 0.3 and the next step is 0.066. At s = 0 the step is EpsX = 0.0001.
                 sfun = styf * Dratio(id)
-                If System.Math.Abs(sfun) < EpsX(id) Then sfun = EpsX(id)
+                If Math.Abs(sfun) < EpsX(id) Then sfun = EpsX(id)
                 If k = 1 Or xs <> xd(id) Or sfun <> xhb(id) Then kmodi = 1
                 xd(id) = xs
                 xhb(id) = sfun
@@ -1172,7 +1172,7 @@ Public Class FEM2Cal3
                 Else
                     sfun = Dratio(id)
                     Dratio(id) = CRed * sfun
-                    If System.Math.Abs(Xvar(id) * Dratio(id)) < EpsX(id) Then
+                    If Math.Abs(Xvar(id) * Dratio(id)) < EpsX(id) Then
                         Dratio(id) = sfun
                     End If
                 End If
@@ -1377,7 +1377,7 @@ Public Class FEM2Cal3
                 dv(js) = Tf(id + js)
                 ' Keeps, for each DOF, the signed value of largest magnitude and its input node
                 ' number.
-                If System.Math.Abs(dv(js)) > System.Math.Abs(DispMax(js)) Then
+                If Math.Abs(dv(js)) > Math.Abs(DispMax(js)) Then
                     DispMax(js) = dv(js)
                     KDispMax(js) = jd
                 End If
@@ -1552,7 +1552,7 @@ Public Class FEM2Cal3
         Dim ub As Single
         ub = 0.0F
         For i = 1 To Npoint
-            If System.Math.Abs(X(i)) < rlim Then
+            If Math.Abs(X(i)) < rlim Then
                 k = Ndim * (Kcomp(i) - 1) + 1
                 Call RestCond(k, mb, ub)
             End If
@@ -1569,7 +1569,7 @@ Public Class FEM2Cal3
         For ie = 1 To Nelem
             For is1 = 1 To 8
                 ks = NNelem(ie, is1)
-                rbuf = System.Math.Abs(X(ks))
+                rbuf = Math.Abs(X(ks))
                 If rbuf > rmax Then rmax = rbuf
             Next is1
         Next ie
@@ -2332,9 +2332,9 @@ Public Class FEM2Cal3
         If Ntype = 3 Then
             For i = 1 To 2
                 If i = 1 Then
-                    da = System.Math.Abs(txz)
+                    da = Math.Abs(txz)
                 Else
-                    da = System.Math.Abs(tyz)
+                    da = Math.Abs(tyz)
                 End If
                 If da > stmax Then stmax = da
             Next i
@@ -2406,7 +2406,7 @@ Public Class FEM2Cal3
                     KStMax(j) = ip
                 End If
             Else
-                If System.Math.Abs(sdx(j)) > System.Math.Abs(Me.StMax(j)) Then
+                If Math.Abs(sdx(j)) > Math.Abs(Me.StMax(j)) Then
                     Me.StMax(j) = sdx(j)
                     KStMax(j) = ip
                 End If
@@ -2597,7 +2597,7 @@ Public Class FEM2Cal3
                 For i = 1 To Nall
                     rbuf = Math.Abs(Tf(i) - Tfx(i))
                     If rbuf > diff Then diff = rbuf
-                    rbuf = System.Math.Abs(Tfx(i))
+                    rbuf = Math.Abs(Tfx(i))
                     If rbuf > bmax Then bmax = rbuf
                     Tfx(i) = Tf(i)
                 Next i

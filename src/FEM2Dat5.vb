@@ -1,7 +1,5 @@
 Option Explicit On 
 
-Imports System.IO
-
 Public Class FEM2Dat5
     Inherits System.Windows.Forms.Form
 

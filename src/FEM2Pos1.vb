@@ -1,4 +1,3 @@
-Imports System.IO
 Public Class FEM2Pos1
     ''' <summary>
     ''' Holds the maximum-value summary. It stays empty until the first read, and Button3 reads the
