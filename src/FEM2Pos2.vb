@@ -131,7 +131,7 @@ Public Class FEM2Pos2
         Next
         s = "等高線図    " & Vname & "    最大＝" & Str(Vmax) & "    最小＝" & Str(Vmin)
         If Vmax = Vmin Then s &= "    （最大と最小が等しいため等高線なし）"
-        Label1.Text = Title & Chr(13) & Chr(10) & s
+        Label1.Text = Title & vbCrLf & s
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         PictureBox1.Image = PicImage
         Dim gr As Graphics = Graphics.FromImage(PicImage)

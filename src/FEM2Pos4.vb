@@ -264,10 +264,10 @@ Public Class FEM2Pos4
     Private Sub MousePointDisp(ByRef gr As Graphics, ByRef xsb() As Single, ByRef ysb() As Single)
         Dim nk, nlen As Integer
         Dim diam, xcenter, ycenter, xb, yb, dnode As Single
-        Dim colorα As Pen = New Pen(Color.Purple)
+        Dim purplePen As Pen = New Pen(Color.Purple)
         Dim strb As String
 
-        colorα.Width = 3
+        purplePen.Width = 3
         nk = KmousePoint
         dnode = Tdisp(nk, 1)
 
@@ -276,7 +276,7 @@ Public Class FEM2Pos4
         XYCalc2(0, xcenter, ycenter)
         diam = 8.0F
         xb = 2.0F * diam
-        gr.DrawEllipse(colorα, xcenter - diam, ycenter - diam, xb, xb)
+        gr.DrawEllipse(purplePen, xcenter - diam, ycenter - diam, xb, xb)
 
         xcenter = xcenter - diam
         ' When the circle is within 121 pixels of the right edge, the label moves left about 7
@@ -307,8 +307,8 @@ Public Class FEM2Pos4
         End If
 
         strb = "δZ" + Str(dnode)
-        DrawNodeVar(gr, strb, xcenter, ycenter)                                 '  Draw.vb
-        colorα.Dispose()
+        DrawNodeVar(gr, strb, xcenter, ycenter)
+        purplePen.Dispose()
     End Sub
 
     Private Sub ParamDisp()

@@ -220,7 +220,7 @@ Public Class FEM2Pos6
         End If
         LabBuf = "変位図    " & xt & Str(dxb)
         LabBuf = LabBuf & "    " & yt & Str(dyb)
-        Label1.Text = Title & Chr(13) & Chr(10) & LabBuf
+        Label1.Text = Title & vbCrLf & LabBuf
 
         If KmousePoint > 0 Then
             Call MousePointDisp(gr)
@@ -347,7 +347,7 @@ Public Class FEM2Pos6
             If Yupper < ytmp + 40.0! Then ytmp = xx - d1 - 42.0!
         End If
         dis1 = Math.Sqrt(dmm(1) ^ 2 + dmm(2) ^ 2)
-        ba = "全δ" & Str(dis1) & Chr(13) & Chr(10)
+        ba = "全δ" & Str(dis1) & vbCrLf
         If Ntype < 3 Then
             ka = "δX " '直角座標の時
             ki = "δY "
@@ -355,7 +355,7 @@ Public Class FEM2Pos6
             ka = "δR " '円筒座標の時
             ki = "δZ "
         End If
-        ba = ba & ka & Str(dmm(1)) & Chr(13) & Chr(10)
+        ba = ba & ka & Str(dmm(1)) & vbCrLf
         ba = ba & ki & Str(dmm(2))
         Call DrawNodeVar(gr, ba, xtmp, ytmp)
         pen.Dispose()
