@@ -207,13 +207,13 @@ Public Class FEM2Menu
         OptFileIn()
         ' The designer leaves these items unchecked, so only a Koption value above zero turns a
         ' check on.
-        If (Koption(1) > 0) Then
+        If Koption(1) > 0 Then
             MenuOpt1.Checked = True
         End If
-        If (Koption(2) > 0) Then
+        If Koption(2) > 0 Then
             MenuOpt2.Checked = True
         End If
-        If (Koption(3) > 0) Then
+        If Koption(3) > 0 Then
             MenuOpt3.Checked = True
         End If
 

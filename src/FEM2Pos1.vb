@@ -34,7 +34,7 @@ Public Class FEM2Pos1
         ' Nothing, which joins as empty text.
         Do
             Lin = myReader.ReadLine()
-        Loop Until Lin Is Nothing OrElse Lin = ("＜最大値データ＞")
+        Loop Until Lin Is Nothing OrElse Lin = "＜最大値データ＞"
         Lin = myReader.ReadLine()
         Res = Lin
         Lin = myReader.ReadLine()
@@ -51,7 +51,7 @@ Public Class FEM2Pos1
 
         myReader.Close()                                               '  ファイルを閉じる
 
-    End Sub              '
+    End Sub
 
     ''' <summary>
     ''' Kvalue is the number of the checked button, so its meaning depends on the type. For example,

@@ -289,7 +289,7 @@ Public Class FEM2Post
         For i = 3 To 5
             ' i = 3 and 5 are always prepared, and i = 4 only for Ntype 3. For other types np =
             ' nd1d = 2, so every displacement maximum goes into rb(3) and rb(4) stays 0.
-            If (i <> 4 Or (i = 4 And Ntype = 3)) Then
+            If i <> 4 Or (i = 4 And Ntype = 3) Then
                 rmax = rb(i) * rd
                 RoundPrep(kind(i), nx(i), rmax)
             End If
