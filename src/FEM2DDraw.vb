@@ -5,7 +5,7 @@ Public Class FEM2DDraw
     Dim InitFlag, KdispBound As Integer, KdispENum As Integer, KdispLoad As Integer, KdispMNum As Integer
     Dim KdispPNum As Integer, KdispSpring As Integer, KeyCtrl As Integer, KmouseDrag As Integer, KspecR As Integer
     Dim Nstore As Integer
-    Dim DrawRatio, PnormS, PTangS As Single
+    Dim DrawRatio As Single
     Dim Xm0, Ym0, Xm1, Ym1, Xmb, Ymb, Xmove, Ymove As Single
     Dim XYfocus As Rectangle
     Dim KdrawStore(,) As Integer

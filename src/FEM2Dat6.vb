@@ -4,15 +4,10 @@ Public Class FEM2Dat6
     Dim Nfp As Integer
     Dim Fsum As Single
     Dim Rlen As Single
-    Dim Kat() As Integer
-    Dim NNmesh(,) As Integer
-    Dim Npmesh() As Integer
     Dim Aratio() As Single
     Dim Cx(2) As Single
     Dim Cy(2) As Single
     Dim Fpoint() As Single
-    Dim Xbuf() As Single
-    Dim Ybuf() As Single
     Dim XPL() As Single
     Dim YPL() As Single
     Dim Xfp() As Single

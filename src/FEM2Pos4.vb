@@ -8,7 +8,6 @@ Public Class FEM2Pos4
     Dim XYfocus As Rectangle      'マウス指示の枠内
     Dim KdrawStore(,) As Integer
     Dim KE1Store(8), KE2Store(8), KMDragStore(8), LineWStore(8) As Integer
-    Dim DistFStore(8) As Single
     Dim Xmodel2(), Ymodel2(), Zmodel2(), Xscreen2(), Yscreen2(), Xview2(), Yview2(), Zview2() As Single
 
     Private Sub CoordiChange2(ByVal rlenb As Single)
