@@ -53,6 +53,7 @@ Public Class FEM2DDraw1
         End If
         Dim f As New FEM2DDraw2
         f.ShowDialog()
+        f.Dispose()
         Me.Close()
     End Sub
 

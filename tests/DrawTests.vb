@@ -63,8 +63,9 @@ Public Class DrawTests
     ''' Chooses the kind in FEM2DDraw1 and types one row into FEM2DDraw2's grid, then 設定.
     ''' </summary>
     Private Shared Sub SetData(ByVal kind As Integer, ByVal row As Integer, ParamArray values() As String)
+        Dim g As FEM2DDraw2 = Nothing
         Handlers("FEM2DDraw2") = Sub(f As Form)
-                                     Dim g As FEM2DDraw2 = CType(f, FEM2DDraw2)
+                                     g = CType(f, FEM2DDraw2)
                                      Dim t As DataTable = CType(g.DataGrid1.DataSource, DataTable)
                                      For c As Integer = 0 To values.Length - 1
                                          If values(c) IsNot Nothing Then t.Rows(row)(c) = values(c)
@@ -74,6 +75,7 @@ Public Class DrawTests
         Dim d1 As FEM2DDraw1 = Opened(Of FEM2DDraw1)()
         CType(d1.Controls("RadioButton" & kind), RadioButton).Checked = True
         d1.Button1.PerformClick()
+        Assert.True(g.IsDisposed)
     End Sub
 
     <Fact>
